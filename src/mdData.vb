@@ -55,6 +55,50 @@ Module mdData
     Public SolPath As String
     Public strSolADispPat As String = "0.0"
 
+    '//通訊制御シーケンス (ClsCont.DoContMain の工程)
+    Enum SeqCont As Integer
+        SeqOff = 0          '停止
+        ComInit = 1         'COM設定読出し
+        ComEntry = 2        'COMポートオープン
+        ComStartCmd = 4     '状態読出し
+        ComExit = 5         '処理待ち
+        ComLifeCt = 7       'カウンタ読込み
+        ComMoniJob = 9      '全パラメータ読込み
+        ComCtClr = 10       'カウンタクリア
+        ComErrClr = 11      'エラークリア
+        ComErrReq = 12      'エラー読込み
+        ComErrCtr = 13      'エラーカウント
+        ComMnEnb = 14       'モニタ有効
+        ComEvMoni = 15      '電圧読込み
+        ComPlVerChk = 16    'Ver読込み
+        ComStop = 17        'ストップ要求
+        ComStart = 18       'スタート要求
+        IniParaRcv = 20     'パラメータ受信
+        TimeWait = 30       '通訊停止
+        SeqErr = 90         'エラー
+    End Enum
+    '//COMPort.ComOnline / ComEnable
+    Enum ComState As Integer
+        Offline = 0
+        Ofline = 0
+        Disable = 0
+        Online = 1
+    End Enum
+    '//一斉送信結果
+    Enum ComRet As Integer
+        comOk = 0
+        comErr = 1
+        comInAct = 2        '動作中
+    End Enum
+    '//ClsData.iStsStatus
+    Enum StsStatus As Integer
+        StoTimeOut = 5      '指定回数停止 (G)
+        StsErrStop = 6      'エラー停止 (E)
+    End Enum
+    '//ClsData.iStartFl
+    Public Const StsStop As Integer = 0
+    Public Const StsStart As Integer = 1
+
     Enum DgvSettei As Integer
         No = 0
         Sol1 = 1
@@ -122,3 +166,15 @@ Module mdData
         End Sub
     End Class
 End Module
+''' <summary>
+''' Serial port settings: InitPort fills them, IniData loads and saves them, and
+''' COMPort.Get_Com_Setting applies them to the port.
+''' </summary>
+Public Class ClsCom
+    Public Shared com As String = ""
+    Public Shared baud_rate As Integer
+    Public Shared parity As Integer
+    Public Shared datalength As Integer
+    Public Shared stopbit As Integer
+    Public Shared ReadTimeout As Integer
+End Class
