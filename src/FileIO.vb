@@ -3,7 +3,7 @@ Imports System.Text        'Encoding
 
 Public Class FileIo
     Public SaveFileName As String
-    Public DirectryName As String
+    Public DirectryName As String = ""
     Public strTime As String
 
     Public Sub Initialize()

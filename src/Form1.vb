@@ -454,6 +454,7 @@ Public Class Form1
 
         If ClsData.fCountPSec > SolSet(SolSet.Length - 1).CtPSec Then           'データテーブル最大数よりデータが大きいとき
             ClsData.fCountPSec = SolSet(SolSet.Length - 1).CtPSec
+            SolSetNo = SolSet.Length - 1
         End If
 
         ' All timing values come from the single chosen row, so they stay consistent with one
