@@ -553,6 +553,7 @@ Public Class COMPort
                                         rx_stat = 0
                                     Else
                                         ComOnline = 0
+                                        rx_stat = 0
                                     End If
                                 Catch ex As Exception
                                     rx_stat = 0

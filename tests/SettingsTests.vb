@@ -140,6 +140,27 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub ReplyWithBadChecksumIsNotTakenAndTheNextOneIs()
+        Dim com As New COMPort()
+        Dim bad As String = "ARCT00000005"
+        Dim good As String = "ARCT00000007"
+        com.BccSet(good)
+        MoniStr = "SRCT?7B"
+        For Each c As Char In bad & "00" & vbCr
+            com.RxTextJob(AscW(c))
+        Next
+        Assert.Equal(0, com.BccCheck(ClsData.strRx))    'RsSendReceive は取らずに再送する
+        RcvOkFl = 0
+        For Each c As Char In good & vbCr
+            com.RxTextJob(AscW(c))
+        Next
+        MoniStr = ""
+        Assert.Equal(1, RcvOkFl)
+        Assert.Equal(good, ClsData.strRx)
+        Assert.Equal(1, com.BccCheck(ClsData.strRx))
+    End Sub
+
+    <Fact>
     Public Sub LampColoursShowSolenoidAndSwitchErrors()
         Dim main As Form1 = ShownLamps()
         ClsData.iSwMoniFl = 1
