@@ -132,9 +132,7 @@ Public Class SettingsTests
         Dim frame As String = "ASTM"
         com.BccSet(frame)
         MoniStr = ""
-        For Each c As Char In frame & vbCr
-            com.RxTextJob(AscW(c))
-        Next
+        Feed(com, frame)
         Assert.Equal(4, ClsData.iStsStatus)
         Assert.Equal(1, ClsData.iStartFl)
     End Sub
@@ -146,14 +144,10 @@ Public Class SettingsTests
         Dim good As String = "ARCT00000007"
         com.BccSet(good)
         MoniStr = "SRCT?7B"
-        For Each c As Char In bad & "00" & vbCr
-            com.RxTextJob(AscW(c))
-        Next
+        Feed(com, bad & "00")
         Assert.Equal(0, com.BccCheck(ClsData.strRx))    'RsSendReceive は取らずに再送する
         RcvOkFl = 0
-        For Each c As Char In good & vbCr
-            com.RxTextJob(AscW(c))
-        Next
+        Feed(com, good)
         MoniStr = ""
         Assert.Equal(1, RcvOkFl)
         Assert.Equal(good, ClsData.strRx)
@@ -188,6 +182,13 @@ Public Class SettingsTests
         ClsData.iStsStatus = StsStatus.StsErrStop
         main.DispStatus()
         Assert.EndsWith("エラー発生　停止", main.LbStatus.Text)
+    End Sub
+
+    '//受信データを1バイトずつ、CR まで
+    Private Shared Sub Feed(com As COMPort, frame As String)
+        For Each c As Char In frame & vbCr
+            com.RxTextJob(AscW(c))
+        Next
     End Sub
 
     '//ランプ (LbSol01～16) を持つ Form1。ランプ盤を表示中のフォームに移して Visible を読めるようにする
