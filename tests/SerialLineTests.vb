@@ -76,6 +76,8 @@ Public Class TesterLine
     '//ケーブルと試験機
     Public Sub Plug()
         Dim tty As String = Path.Combine(Dir, "tty.tester")
+        File.Delete(Port)
+        File.Delete(tty)
         Cable = Process.Start("socat", $"pty,raw,echo=0,link={Port} pty,raw,echo=0,link={tty}")
         WaitFor(Function() File.Exists(tty), 10)
         Tester = New Process With {.StartInfo = New ProcessStartInfo("mono", $"Tester.exe {tty}") With {

@@ -13,9 +13,8 @@ Imports System.Threading
 Module Tester
 
     '//名前の長いものから照合する
-    Private ReadOnly Names() As String = {"PARA", "UNIT", "PCT", "RCT", "KCT", "CYT", "RES", "PWM", "MON", "MEN", "MER",
-                                          "RUN", "SER", "ETP", "ECT", "VRQ", "DSW", "VER", "WR", "ON", "OF", "DM", "ST", "A"}
-    '//書込みで保持する設定 (読出し応答の形)
+    Private ReadOnly Names() As String = {"PARA", "PCT", "RCT", "KCT", "CYT", "RES", "MON", "MEN", "MER", "RUN", "SER",
+                                          "ETP", "ECT", "VRQ", "DSW", "WR", "ON", "OF", "DM", "ST", "A"}
     '//書込みで保持する設定 (読出し応答の形)。初期値は工場出荷値: 8本、1回/秒 (オン 100ms、オフ 25ms)、0.3A
     Private ReadOnly Para As New Dictionary(Of String, String) From {
         {"PCT", "00001000"}, {"KCT", "008"}, {"ON", "0100"}, {"OF", "0025"}, {"CYT", "001000"}, {"RES", "000"},
@@ -108,10 +107,13 @@ Module Tester
                 Console.WriteLine("> " & req & "  (BCC NG)")
                 Continue Do
             End If
-            Dim rep As String
+            Dim rep As String = ""
             SyncLock Lock
                 Tick()
-                rep = Answer(req.Substring(0, req.Length - 2))
+                Try
+                    rep = Answer(req.Substring(0, req.Length - 2))
+                Catch                                   '形の崩れた要求には応答しない
+                End Try
             End SyncLock
             Console.WriteLine("> " & req & "  < " & rep)
             If rep = "" Then Continue Do
