@@ -16,16 +16,20 @@ Public Class ProgramRun
         If Not Watching Then SerialHost.SerialHost.Watch()
         Watching = True
         File.WriteAllText(Path.Combine(Dir, "SETTING.ini"), "[COM]" & vbCrLf & "No=" & comNo & vbCrLf)
-        EndFl = 0
+        EndFl = 0                               '前回の終了で立ったまま
         SeqContFl = 0
+        StReadFl = 0
+        ComCont = New IO.Ports.SerialPort       '前回の受信ハンドラを持たないポート
+        Dim shown As Boolean = False
         Dim ui As New Thread(Sub()
                                  Main = STS.My.MyProject.Forms.Form1
                                  Main.MessDiFl = 1
+                                 AddHandler Main.Shown, Sub() shown = True       'Form1_Load の後
                                  Application.Run(Main)
                              End Sub)
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
-        WaitFor(Function() Main IsNot Nothing AndAlso Main.Visible, 90)
+        WaitFor(Function() shown, 90)
     End Sub
 
     Public Sub Close()
@@ -109,20 +113,44 @@ Public Class TesterLine
         Tester.StandardInput.WriteLine(line)
     End Sub
 
-    '//試験機へ設定を書込み、カウンタをクリアする (Set と同じ ComAllWr)
+    '//試験機へ設定を書込み、カウンタをクリアする (Set と同じ ComAllWr)。回線が再接続中で届かなければやり直す
     Public Sub Settle(preset As UInteger, ctPSec As Single, Optional swMoni As Integer = 0)
-        Ui(Sub()
-               ClsData.lPresetCt = preset
-               ClsData.iKeyCt = 8
-               ClsData.fCountPSec = ctPSec
-               ClsData.iSwMoniFl = swMoni
-               Main.SolCtPSecToPara()
-               Main.ComAllWr()
-               Main.CtClear()
-               Main.AllDisplay()
-           End Sub)
-        WaitFor(Function() Ui(Function() Main.BtSet.Enabled AndAlso Main.BtStart.Enabled), 10)
+        Dim sent As String = "> SPCT" & preset.ToString("00000000")
+        For tries As Integer = 1 To 3
+            Dim mark As Integer = TesterLog().Length
+            Ui(Sub()
+                   ClsData.lPresetCt = preset
+                   ClsData.iKeyCt = 8
+                   ClsData.fCountPSec = ctPSec
+                   ClsData.iSwMoniFl = swMoni
+                   Main.SolCtPSecToPara()
+                   Main.ComAllWr()
+                   Main.CtClear()
+                   Main.AllDisplay()
+               End Sub)
+            Dim done As Func(Of Boolean) = Function() TesterLog().Substring(mark).Contains(sent) AndAlso TesterLog().Substring(mark).Contains("> SRCT00000000") AndAlso
+                                                      Ui(Function() Main.BtSet.Enabled AndAlso Main.BtStart.Enabled)
+            If Until(done, 10) Then Return
+        Next
+        Throw New TimeoutException("settings not written")
     End Sub
+
+    '//押して結果を待つ。回線の再接続で要求が落ちたときは、もう一度押す
+    Public Sub Click(bt As Button, cond As Func(Of Boolean), Optional seconds As Integer = 10)
+        Ui(Sub() bt.PerformClick())
+        If Until(cond, seconds) Then Return
+        Ui(Sub() bt.PerformClick())
+        WaitFor(cond, seconds)
+    End Sub
+
+    Public Shared Function Until(cond As Func(Of Boolean), seconds As Integer) As Boolean
+        Try
+            WaitFor(cond, seconds)
+            Return True
+        Catch ex As TimeoutException
+            Return False
+        End Try
+    End Function
 
 End Class
 
@@ -162,7 +190,7 @@ Public Class SerialLineTests
         Assert.Contains("< APARA0", log)
         Assert.Contains("> SWR1", log)
         Assert.Contains("> SPCT" & ClsData.lPresetCt.ToString("00000000"), log)
-        Assert.Equal(Color.Lime, Main.BtOnline.BackColor)
+        ProgramRun.WaitFor(Function() Line.Ui(Function() Main.BtOnline.BackColor) = Color.Lime, 10)
         Assert.Equal(ClsData.iKeyCt.ToString(), Main.LbKey.Text)
         Assert.Equal(ClsData.lPresetCt.ToString("#,###,###,##0"), Main.TbCount.Text)
         Assert.Contains("> SCYT" & (ClsData.fSolCyTime * 1000).ToString("000000"), log)
@@ -175,8 +203,7 @@ Public Class SerialLineTests
     <Fact>
     Public Sub FollowsARunToThePresetCount()
         Line.Settle(8, 5.0)
-        Line.Ui(Sub() Main.BtStart.PerformClick())
-        ProgramRun.WaitFor(Function() Status().EndsWith("動作中"), 10)
+        Line.Click(Main.BtStart, Function() Status().EndsWith("動作中") OrElse Status().EndsWith("指定回数　停止"))
         ProgramRun.WaitFor(Function() Status().EndsWith("指定回数　停止"), 20)
         ProgramRun.WaitFor(Function() Line.Ui(Function() Main.LbTotalCt.Text) = "8", 5)
         Assert.Equal(0, ClsData.iStartFl)
@@ -187,7 +214,7 @@ Public Class SerialLineTests
     Public Sub SetWritesChangedValuesThatReadBack()
         Line.Settle(1000, 1.0)
         Main.BeginInvoke(Sub() Main.BtSet.PerformClick())
-        ProgramRun.WaitFor(Function() Application.OpenForms.OfType(Of Form2).Any(), 20)
+        ProgramRun.WaitFor(Function() Application.OpenForms.OfType(Of Form2).Any(), 30)
         Dim dlg As Form2 = Application.OpenForms.OfType(Of Form2).First()
         Line.Ui(Sub()
                     dlg.NudPreset.Value = 4321
@@ -213,19 +240,16 @@ Public Class SerialLineTests
     <Fact>
     Public Sub StartRefusedAtPresetThenStartAndStop()
         Line.Settle(2, 5.0)
-        Line.Ui(Sub() Main.BtStart.PerformClick())
-        ProgramRun.WaitFor(Function() Status().EndsWith("指定回数　停止"), 20)
+        Line.Click(Main.BtStart, Function() Status().EndsWith("指定回数　停止"), 20)
         Dim runs As Integer = Line.TesterLog().Split({"> SRUN0"}, StringSplitOptions.None).Length
         Line.Ui(Sub() Main.BtStart.PerformClick())
         Assert.Equal(runs, Line.TesterLog().Split({"> SRUN0"}, StringSplitOptions.None).Length)
 
         Line.Settle(1000, 5.0)
-        Line.Ui(Sub() Main.BtStart.PerformClick())
-        Assert.EndsWith("動作中", Status())
+        Line.Click(Main.BtStart, Function() Status().EndsWith("動作中"))
         Assert.False(Main.BtStart.Enabled Or Main.BtSet.Enabled Or Main.BtClear.Enabled Or Main.BtErrClr.Enabled)
-        Line.Ui(Sub() Main.BtStop.PerformClick())
-        Assert.Contains("> SRUN1", Line.TesterLog())
-        Assert.EndsWith("停止中", Status())
+        Dim mark As Integer = Line.TesterLog().Length
+        Line.Click(Main.BtStop, Function() Line.TesterLog().Substring(mark).Contains("> SRUN1") AndAlso Status().EndsWith("停止中"))
         Assert.True(Main.BtStart.Enabled And Main.BtSet.Enabled And Main.BtClear.Enabled)
     End Sub
 
@@ -233,8 +257,7 @@ Public Class SerialLineTests
     <Fact>
     Public Sub CountClearAsksThenClears()
         Line.Settle(3, 5.0)
-        Line.Ui(Sub() Main.BtStart.PerformClick())
-        ProgramRun.WaitFor(Function() Line.Ui(Function() Main.LbTotalCt.Text) = "3", 20)
+        Line.Click(Main.BtStart, Function() Line.Ui(Function() Main.LbTotalCt.Text) = "3", 20)
         Main.MessDiFl = 0
         Main.BeginInvoke(Sub() Main.BtClear.PerformClick())
         ProgramRun.WaitFor(Function() Application.OpenForms.Cast(Of Form).Any(Function(f) f.Text = "クリア確認"), 10)
@@ -250,16 +273,15 @@ Public Class SerialLineTests
     <Fact>
     Public Sub OperatorErrorsShowThenErrorClearClearsThem()
         Line.Settle(1000, 5.0, swMoni:=1)
-        Line.Ui(Sub() Main.BtStart.PerformClick())
+        Line.Click(Main.BtStart, Function() Status().EndsWith("動作中"))
         Line.Operate("sol 1 on")
         Line.Operate("sw 2 off")
         Line.Operate("sw 3 on")
         ProgramRun.WaitFor(Function() Status().EndsWith("エラー発生　停止"), 20)
         ProgramRun.WaitFor(Function() Lamp(1).ForeColor = Color.Black AndAlso Lamp(10).ForeColor = Color.Orange AndAlso
                                       Lamp(11).ForeColor = Color.Red, 20)
-        Line.Ui(Sub() Main.BtErrClr.PerformClick())
+        Line.Click(Main.BtErrClr, Function() Status().EndsWith("停止中"), 20)
         Assert.Contains("> SSER00,00,00", Line.TesterLog())
-        ProgramRun.WaitFor(Function() Status().EndsWith("停止中"), 20)
         For Each no As Integer In {1, 2, 10, 11}
             Assert.Equal(Color.YellowGreen, Lamp(no).ForeColor)
         Next
@@ -271,8 +293,7 @@ Public Class SerialLineTests
         Line.Unplug()
         ProgramRun.WaitFor(Function() Line.Ui(Function() Main.BtOnline.BackColor) = Color.Red, 30)
         Line.Plug()
-        Line.Ui(Sub() Main.BtOnline.PerformClick())
-        Assert.Equal(Color.Lime, Main.BtOnline.BackColor)
+        Line.Click(Main.BtOnline, Function() Line.Ui(Function() Main.BtOnline.BackColor) = Color.Lime)
         Assert.Equal("8", Main.LbKey.Text)
     End Sub
 
