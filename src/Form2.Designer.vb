@@ -33,6 +33,8 @@ Partial Class Form2
         Me.CbSwMoni = New System.Windows.Forms.CheckBox
         Me.BtMoni = New System.Windows.Forms.Button
         Me.BtClose = New System.Windows.Forms.Button
+        Me.BtFileSave = New System.Windows.Forms.Button
+        Me.BtFileRead = New System.Windows.Forms.Button
         CType(Me.NudPreset, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.NudKeyCt, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.NudSolA, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -126,11 +128,29 @@ Partial Class Form2
         Me.BtClose.Text = "閉じる"
         Me.BtClose.UseVisualStyleBackColor = True
         '
+        'BtFileSave
+        '
+        Me.BtFileSave.Location = New System.Drawing.Point(12, 198)
+        Me.BtFileSave.Name = "BtFileSave"
+        Me.BtFileSave.Size = New System.Drawing.Size(110, 28)
+        Me.BtFileSave.TabIndex = 7
+        Me.BtFileSave.Text = "ファイル保存"
+        Me.BtFileSave.UseVisualStyleBackColor = True
+        '
+        'BtFileRead
+        '
+        Me.BtFileRead.Location = New System.Drawing.Point(130, 198)
+        Me.BtFileRead.Name = "BtFileRead"
+        Me.BtFileRead.Size = New System.Drawing.Size(110, 28)
+        Me.BtFileRead.TabIndex = 8
+        Me.BtFileRead.Text = "ファイル読込"
+        Me.BtFileRead.UseVisualStyleBackColor = True
+        '
         'Form2
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(254, 206)
+        Me.ClientSize = New System.Drawing.Size(254, 240)
         Me.Controls.Add(Me.LbPreset)
         Me.Controls.Add(Me.NudPreset)
         Me.Controls.Add(Me.LbKeyCt)
@@ -142,6 +162,8 @@ Partial Class Form2
         Me.Controls.Add(Me.CbSwMoni)
         Me.Controls.Add(Me.BtMoni)
         Me.Controls.Add(Me.BtClose)
+        Me.Controls.Add(Me.BtFileSave)
+        Me.Controls.Add(Me.BtFileRead)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -165,4 +187,6 @@ Partial Class Form2
     Friend WithEvents CbSwMoni As System.Windows.Forms.CheckBox
     Friend WithEvents BtMoni As System.Windows.Forms.Button
     Friend WithEvents BtClose As System.Windows.Forms.Button
+    Friend WithEvents BtFileSave As System.Windows.Forms.Button
+    Friend WithEvents BtFileRead As System.Windows.Forms.Button
 End Class

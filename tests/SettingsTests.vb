@@ -3,8 +3,8 @@ Imports System.IO
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Jobs 3, 4 and 11 without a tester: the settings dialog, the monitor bits, the rate and solenoid
-''' tables, and the rules they rest on.
+''' Jobs 3, 4, 11 and 13 without a tester: the settings dialog, the monitor bits, the rate and
+''' solenoid tables, the settings file, and the rules they rest on.
 ''' </summary>
 Public Class SettingsTests
     Implements IDisposable
@@ -114,6 +114,43 @@ Public Class SettingsTests
         Assert.Equal(0.63F, ClsData.fSolA)
     End Sub
 
+    ' Job 13: ファイル保存 writes the dialog's values; ファイル読込 puts them back into the dialog and
+    ' ClsData and keeps the folder; a file that isn't a settings file changes nothing.
+    <Fact>
+    Public Sub SettingsFileSavesAndLoadsBack()
+        Dim strFile As String = Path.Combine(Application.StartupPath, "設定.csv")
+        File.Delete(strFile)
+        Dim frm As New Form2()
+        frm.Show()
+        Pump()
+        frm.NudPreset.Value = 2345
+        frm.NudKeyCt.Value = 3
+        frm.CbHindo.SelectedIndex = 2           '2.5 回/秒
+        frm.CbSwMoni.Checked = True
+        Assert.Equal("", Pick(frm.BtFileSave, strFile))
+        frm.NudPreset.Value = 10
+        frm.CbHindo.SelectedIndex = 0
+        ClsData.lPresetCt = 10 : ClsData.iKeyCt = 8 : ClsData.fCountPSec = 1.0 : ClsData.iSwMoniFl = 0
+        Assert.Equal("", Pick(frm.BtFileRead, strFile))
+        Assert.Equal(2345D, frm.NudPreset.Value)
+        Assert.Equal(3D, frm.NudKeyCt.Value)
+        Assert.Equal(2, frm.CbHindo.SelectedIndex)
+        Assert.True(frm.CbSwMoni.Checked)
+        Assert.Equal(2345UI, ClsData.lPresetCt)
+        Assert.Equal(3US, ClsData.iKeyCt)
+        Assert.Equal(0.4F, ClsData.fSolCyTime)
+        Assert.Equal(Dir, STS.My.MyProject.Forms.Form1.File_.DirectryName)
+
+        ClsData.lPresetCt = 77
+        Assert.Equal("対象のファイルでありません。", Pick(frm.BtFileRead, Path.Combine(Application.StartupPath, "sys", "打鍵頻度表.csv")))
+        Assert.Equal(77UI, ClsData.lPresetCt)
+        Assert.Equal(2.5F, ClsData.fCountPSec)
+        Assert.Equal(77D, frm.NudPreset.Value)
+        frm.Close()
+        STS.My.MyProject.Forms.Form1.File_.DirectryName = ""
+        File.Delete(strFile)
+    End Sub
+
     <Fact>
     Public Sub ChecksumMarksAGoodFrameAndRejectsAChangedOne()
         Dim com As New COMPort()
@@ -183,6 +220,28 @@ Public Class SettingsTests
         main.DispStatus()
         Assert.EndsWith("エラー発生　停止", main.LbStatus.Text)
     End Sub
+
+    '//ファイル選択 (Mono ではフォーム) にファイル名を入れて答え、出たメッセージを閉じてその文を返す
+    Private Shared Function Pick(bt As Button, strFile As String) As String
+        Dim strMsg As String = ""
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                    Dim fText = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                    If fText IsNot Nothing Then
+                                        strMsg = fText.GetValue(f)
+                                        f.Close()
+                                    ElseIf f.GetType().Name = "DialogForm" Then
+                                        f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = strFile
+                                        f.Controls.OfType(Of Button).First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                                    End If
+                                Next
+                            End Sub
+        tm.Start()
+        bt.PerformClick()
+        tm.Dispose()
+        Return strMsg
+    End Function
 
     '//受信データを1バイトずつ、CR まで
     Private Shared Sub Feed(com As COMPort, frame As String)
