@@ -471,7 +471,6 @@ Public Class Form1
 
         'ソレノイドNo選択、リレーチェック無
         If ClsData.strSolFileName = ClsData.strSolFileNames(3) Then ClsData.InterLockFl = 0
-        File_ = New FileIo                  'データファイル 読込み書込み初期化
         SolCtPSecToPara()
         ClsData.strSolFileName = SolPath & ClsData.strSolName & ".csv"
         File_.SolDataRead(ClsData.strSolFileName)

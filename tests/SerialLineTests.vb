@@ -15,7 +15,7 @@ Public Class ProgramRun
     Public Sub Start(comNo As String)
         If Not Watching Then SerialHost.SerialHost.Watch()
         Watching = True
-        File.WriteAllText(Path.Combine(Dir, "SETTING.ini"), "[COM]" & vbCrLf & "No=" & comNo & vbCrLf)
+        File.WriteAllText(Path.Combine(Dir, "SETTING.ini"), "[COM]" & vbCrLf & "No=" & comNo & vbCrLf & "[Folder]" & vbCrLf & "CSV=" & Dir & "\" & vbCrLf)
         EndFl = 0                               '前回の終了で立ったまま
         SeqContFl = 0
         StReadFl = 0
@@ -177,12 +177,13 @@ Public Class SerialLineTests
         Return Main.Panel3.Controls("LbSol" & no.ToString("00"))
     End Function
 
-    ' Jobs 1 and 10: closing saves, and the next start against a fresh tester writes the
-    ' program's settings to it and shows them.
+    ' Jobs 1, 10 and 13: closing saves (the CSV folder read at the start with it), and the next
+    ' start against a fresh tester writes the program's settings to it and shows them.
     <Fact>
     Public Sub StartConnectsAndAFreshTesterGetsTheProgramsSettings()
         Line.Close()
         Assert.Contains("COMNo=" & TesterLine.Port, File.ReadAllText(Path.Combine(ProgramRun.Dir, "SETTING.ini")))
+        Assert.Contains("CSV=" & ProgramRun.Dir & "\", File.ReadAllText(Path.Combine(ProgramRun.Dir, "SETTING.ini")))
         Line.Unplug()
         Line.Plug()
         Line.Start(TesterLine.Port)
