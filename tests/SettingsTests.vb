@@ -127,6 +127,7 @@ Public Class SettingsTests
         frm.NudKeyCt.Value = 3
         frm.CbHindo.SelectedIndex = 2           '2.5 回/秒
         frm.CbSwMoni.Checked = True
+        STS.My.MyProject.Forms.Form1.File_.DirectryName = Dir & "sys\"    '[Folder] CSV から始める
         Assert.Equal("", Pick(frm.BtFileSave, strFile))
         frm.NudPreset.Value = 10
         frm.CbHindo.SelectedIndex = 0
