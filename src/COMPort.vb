@@ -542,10 +542,10 @@ Public Class COMPort
                                     ' cut to rx_len, so bytes left over from a longer earlier
                                     ' frame are dropped.
                                     ClsData.strRx = Encoding.GetEncoding(932).GetString(ClsData.RxBufs).Substring(0, rx_len)
-                                    ' RcvOkFl is raised before the checksum test, so RcvWait can
-                                    ' pick up the frame even when RxCalc then fails.
-                                    RcvOkFl = 1
+                                    ' RcvOkFl is raised only after the checksum test. While a
+                                    ' command waits, CommandCheck raises it for that reply alone.
                                     If RxCalc() = True Then
+                                        If MoniStr = "" Then RcvOkFl = 1
                                         wk_st = CommandCheck()
                                         If wk_st = 0 Then
                                             ComOnline = 1
@@ -894,9 +894,9 @@ Public Class COMPort
         Catch
         End Try
 
-        ' Unless the mismatch branch cleared it, RcvOkFl still holds the 1 set by RxTextJob before
-        ' this call. A status frame therefore returns 0 only when it differs from a pending
-        ' command.
+        ' With no command pending, RcvOkFl holds the 1 set by RxTextJob before this call;
+        ' otherwise it holds what the comparison above set. A status frame therefore returns 0
+        ' only when it differs from a pending command.
         If RcvOkFl = 1 Then
             Return 1
         End If

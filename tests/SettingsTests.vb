@@ -182,9 +182,10 @@ Public Class SettingsTests
         Dim good As String = "ARCT00000007"
         com.BccSet(good)
         MoniStr = "SRCT?7B"
-        Feed(com, bad & "00")
-        Assert.Equal(0, com.BccCheck(ClsData.strRx))    'RsSendReceive は取らずに再送する
         RcvOkFl = 0
+        Feed(com, bad & "00")
+        Assert.Equal(0, RcvOkFl)                        'RcvWait は取らない
+        Assert.Equal(0, com.BccCheck(ClsData.strRx))    'RsSendReceive は取らずに再送する
         Feed(com, good)
         MoniStr = ""
         Assert.Equal(1, RcvOkFl)
