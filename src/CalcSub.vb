@@ -37,14 +37,14 @@ Public Class CalcSub
             ' Tables 2, 4, 6 and 7 are searched as descending, so the scan stops at the first
             ' entry below the input; the others stop at the first entry above it.
             If master = 2 Or master = 4 Or master = 6 Or master = 7 Then
-                For num = 0 To ClsData.CaSol.Length / 2 - 1
+                For num = 0 To ClsData.CaSol.GetLength(1) - 1
                     If (ClsData.CaSol(master, num) < InData) Then
                         Exit For
                     End If
                 Next num
 
             Else
-                For num = 0 To ClsData.CaSol.Length / 2 - 1
+                For num = 0 To ClsData.CaSol.GetLength(1) - 1
                     If (ClsData.CaSol(master, num) > InData) Then
                         Exit For
                     End If
@@ -56,8 +56,8 @@ Public Class CalcSub
 
             ' Keeps the index at least one below the last entry so that num + 1 in CalcTable stays
             ' in range; inputs past either end extrapolate from the end segment.
-            If Retdata >= (ClsData.CaSol.Length / 2 - 1) Then
-                Retdata = ClsData.CaSol.Length / 2 - 2
+            If Retdata >= (ClsData.CaSol.GetLength(1) - 1) Then
+                Retdata = ClsData.CaSol.GetLength(1) - 2
             End If
         Catch ex As Exception
 

@@ -112,6 +112,15 @@ Public Class SettingsTests
         calc.SolACheck()
         Assert.Equal(0.63F, ClsData.fSolAMax)
         Assert.Equal(0.63F, ClsData.fSolA)
+
+        ReDim ClsData.CaSol(13, 7)              '宣言どおりの 14 行 8 列: 最後の区間から外挿する
+        For i As Integer = 0 To 7
+            ClsData.CaSol(1, i) = (i + 1) / 10
+            ClsData.CaSol(0, i) = i * i
+        Next
+        ClsData.fSolA = 0.9
+        calc.SolAToN()
+        Assert.Equal(62.0F, ClsData.fSolN)
     End Sub
 
     ' Job 13: ファイル保存 writes the dialog's values; ファイル読込 puts them back into the dialog and
