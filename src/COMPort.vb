@@ -203,7 +203,8 @@ Public Class COMPort
         tmpDate = Date.Now
         tmpDate1 = Date.Now
         ' Use_Flag serialises exchanges, and the wait for it is bounded by ReadTimeout
-        ' milliseconds. On timeout iRet is 3, so RcvWait below is skipped.
+        ' milliseconds. On timeout 3 is returned, and the exchange holding the flag keeps it, its
+        ' MoniStr and its input.
         Do While ClsData.Use_Flag = True
             Thread.Sleep(10)
             tmpTimeSpan = Date.Now - tmpDate
@@ -213,6 +214,7 @@ Public Class COMPort
                 Exit Do
             End If
         Loop
+        If iRet <> 0 Then Return iRet
         ClsData.Use_Flag = True
         Try
             ' MoniStr must hold the command before any reply can arrive, because CommandCheck

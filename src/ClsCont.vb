@@ -1921,8 +1921,9 @@ Public Class ClsCont
                     no = Convert.ToUInt16(ArrayData(0).Substring(4, ArrayData(0).Length - 4))
 
                     If ClsData.lErrCt(no).ToString(ClsData.arrParaForm(21, 0)) <> ArrayData(1) Then
-                        ' Parsed as hex. Example: "0000001F" gives 31.
-                        ClsData.lErrCt(no) = Convert.ToUInt32(ArrayData(1), 16)
+                        ' Eight decimal digits, the checksum after them left out, as ComErrCtRead
+                        ' reads them. Example: "00000031" gives 31.
+                        ClsData.lErrCt(no) = Convert.ToUInt32(ArrayData(1).Substring(0, 8))
                         mdData.iDispChangeFl = 1
                     End If
                     para = RtStr
@@ -2011,6 +2012,8 @@ Public Class ClsCont
 
             End Select
         Catch ex As Exception
+            ' A reply that can't be parsed fails the request, and para is left as it was.
+            Return 1
         End Try
 
         Return 0
@@ -2165,11 +2168,15 @@ Public Class ClsCont
                     Exit Do
                 Else
                     RsSendReceive = "BCC CHECK ERROR"
+                    ' A BCC mismatch counts as a failure too.
+                    Error_cnt = Error_cnt + 1
+                    If Error_cnt >= 3 Then Exit Do
                 End If
             Else
                 Error_cnt = Error_cnt + 1
-                ' Three transport failures end the loop and mark the link offline. With the 300 ms
-                ' pause after the first two, that adds 600 ms on top of three send timeouts.
+                ' Three failures end the loop, and a transport failure marks the link offline.
+                ' With the 300 ms pause after the first two, that adds 600 ms on top of three send
+                ' timeouts.
                 If Error_cnt >= 3 Then
                     RsSendReceive = RsSendReceive + "Sirial Interfase Error"
                     COM_OBJ.ComOnline = 0

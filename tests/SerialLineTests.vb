@@ -13,8 +13,7 @@ Public Class ProgramRun
 
     '//SETTING.ini の [COM] No にポートを書いて起動し、画面が出るまで待つ
     Public Sub Start(comNo As String)
-        If Not Watching Then SerialHost.SerialHost.Watch()
-        Watching = True
+        Watch()
         File.WriteAllText(Path.Combine(Dir, "SETTING.ini"), "[COM]" & vbCrLf & "No=" & comNo & vbCrLf & "[Folder]" & vbCrLf & "CSV=" & Dir & "\" & vbCrLf)
         EndFl = 0                               '前回の終了で立ったまま
         SeqContFl = 0
@@ -30,6 +29,12 @@ Public Class ProgramRun
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
         WaitFor(Function() shown, 90)
+    End Sub
+
+    '//mdData.ComCont の受信イベント (一本だけ)
+    Public Shared Sub Watch()
+        If Not Watching Then SerialHost.SerialHost.Watch()
+        Watching = True
     End Sub
 
     Public Sub Close()
@@ -329,6 +334,118 @@ Public Class NoTesterTests
         Assert.True(seen)
         Assert.Equal(Color.Red, run.Main.BtOnline.BackColor)
         run.Close()
+    End Sub
+
+End Class
+
+''' <summary>
+''' The exchange rules of COMPort and ClsCont.ParaJob on a line whose far end the test answers
+''' itself: replies the tester stand-in never gives, and a line that another exchange holds.
+''' </summary>
+Public Class ExchangeRuleTests
+    Implements IDisposable
+
+    Private ReadOnly Cable As Process
+    Private ReadOnly Requests As New List(Of String)
+    Private Answer As Func(Of String, String)
+    Private ReadOnly Com As COMPort = STS.My.MyProject.Forms.Form1.COM_OBJ
+
+    Public Sub New()
+        Dim port As String = Path.Combine(ProgramRun.Dir, "tty.raw")
+        Dim far As String = Path.Combine(ProgramRun.Dir, "tty.far")
+        File.Delete(port)
+        File.Delete(far)
+        Cable = Process.Start("socat", $"pty,raw,echo=0,link={port} pty,raw,echo=0,link={far}")
+        ProgramRun.WaitFor(Function() File.Exists(far), 10)
+        ClsCom.com = port : ClsCom.baud_rate = 38400 : ClsCom.parity = 0 : ClsCom.datalength = 8 : ClsCom.stopbit = 1 : ClsCom.ReadTimeout = 200
+        ComCont = New IO.Ports.SerialPort
+        Com.Get_Com_Setting("STS", ComCont)
+        ComCont.Open()
+        ProgramRun.Watch()
+        Dim rd As New FileStream(far, FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
+        Dim wr As New FileStream(far, FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
+        Dim th As New Thread(Sub()
+                                 Dim sb As New Text.StringBuilder
+                                 Try
+                                     Do
+                                         Dim b As Integer = rd.ReadByte()
+                                         If b < 0 Then Thread.Sleep(10) : Continue Do
+                                         If b <> 13 Then sb.Append(ChrW(b)) : Continue Do
+                                         SyncLock Requests
+                                             Requests.Add(sb.ToString())
+                                         End SyncLock
+                                         Dim tx() As Byte = Text.Encoding.ASCII.GetBytes(Answer(sb.ToString()) & vbCr)
+                                         sb.Clear()
+                                         wr.Write(tx, 0, tx.Length)
+                                         wr.Flush()
+                                     Loop
+                                 Catch                                      'ケーブルを外した
+                                 End Try
+                             End Sub) With {.IsBackground = True}
+        th.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ComCont.Close()
+        Cable.Kill()
+        Cable.WaitForExit()
+        ClsData.Use_Flag = False
+        MoniStr = ""
+        ClsCom.ReadTimeout = 1000
+    End Sub
+
+    '//チェックサムを付けた応答
+    Private Function Frame(text As String) As String
+        Com.BccSet(text)
+        Return text
+    End Function
+
+    '//ClsCont の要求を別スレッドで。20 秒で終わらなければ失敗
+    Private Shared Function Job(req As Func(Of Integer)) As Integer
+        Dim ret As Integer = -1
+        Dim th As New Thread(Sub() ret = req()) With {.IsBackground = True}
+        th.Start()
+        Assert.True(th.Join(20000), "request never ended")
+        Return ret
+    End Function
+
+    ' A reply that ParaJob can't read fails the request and leaves para; three replies whose
+    ' checksum is in lower case (RxCalc takes them, BccCheck does not) end the retries.
+    <Fact>
+    Public Sub RepliesThatCannotBeTakenFailTheRequest()
+        Dim strKey As String = "keep"
+        Answer = Function(req) Frame("AKCTx08")
+        Assert.NotEqual(0, Job(Function() ClsCont.ParaJob(6, 0, strKey)))
+        Assert.Equal("keep", strKey)
+
+        Requests.Clear()
+        Answer = Function(req) "AKCT008bb"
+        Assert.Equal(2, Job(Function() ClsCont.ParaJob(6, 0, strKey)))
+        Assert.Equal(3, Requests.Count)
+    End Sub
+
+    ' Job 8: the error count of a channel is eight decimal digits, as ComErrCtRead reads it.
+    <Fact>
+    Public Sub ErrorCountReplyReadsAsDecimal()
+        Answer = Function(req) Frame("AECT03,00000012")
+        Assert.Equal(0, Job(Function() ClsCont.ParaJob(21, 0, "03,?")))
+        Assert.Equal(12UI, ClsData.lErrCt(3))
+        ClsData.lErrCt(3) = 0
+    End Sub
+
+    ' A line that another exchange holds past ReadTimeout: the request is not written, and that
+    ' exchange keeps its flag and its pending command.
+    <Fact>
+    Public Sub BusyLineIsLeftToTheExchangeHoldingIt()
+        Answer = Function(req) Frame("ASTI")
+        ClsData.Use_Flag = True
+        MoniStr = "SRCT?7B"
+        Dim rx As String = ""
+        Assert.Equal(3, Com.COM_Send_Receive(ComCont, "SST?39", rx, vbCr))
+        Assert.True(ClsData.Use_Flag)
+        Assert.Equal("SRCT?7B", MoniStr)
+        Thread.Sleep(300)
+        Assert.Empty(Requests)
     End Sub
 
 End Class
