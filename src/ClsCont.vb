@@ -79,9 +79,6 @@ Public Class ClsCont
 
 
         Dim wTime As System.TimeSpan
-        ' Monitor locks are reentrant on the same thread, so the nested Enter calls in the request
-        ' functions do not block this thread.
-        System.Threading.Monitor.Enter(Form1.Cont)
 
         StTime = System.DateTime.Now() '制御開始時間
         EdTime = System.DateTime.Now()
@@ -90,6 +87,9 @@ Public Class ClsCont
             Exit Sub
         End If
         DoContMainFl = 1
+        ' Monitor locks are reentrant on the same thread, so the nested Enter calls in the request
+        ' functions do not block this thread. All of them are released when the loop ends.
+        System.Threading.Monitor.Enter(Form1.Cont)
 
         ' Each request step checks SeqContFl again after its call returns. A value written there
         ' while the call ran takes precedence, and the result of the call is dropped.
@@ -562,6 +562,9 @@ Public Class ClsCont
 
 
         System.Console.WriteLine("終わりました")
+        Do While System.Threading.Monitor.IsEntered(Form1.Cont)
+            System.Threading.Monitor.Exit(Form1.Cont)
+        Loop
         DoContMainFl = 0
     End Sub
     '-----Ｅｎｄ------------------------------------------------------------------------
