@@ -979,7 +979,9 @@ Public Class Form1
 
     End Sub
     Private Sub BtStart_Click(sender As Object, e As EventArgs) Handles BtStart.Click
-        If btStartFl Then btStartFl = 1
+        ' A click delivered by DoEventsJob while the start sequence still runs returns here.
+        If btStartFl Then Exit Sub
+        btStartFl = 1
         If ClsData.iStartFl Then
             DispStartDiEi(1)
             btStartFl = 0
