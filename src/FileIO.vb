@@ -50,7 +50,7 @@ Public Class FileIo
         Dim d As DateTime = DateTime.Now            'test flag
         Try
             If File.Exists(FileName) = False Then      'file make
-                DataWrite(FileName, str & vbCrLf, 1)
+                If DataWrite(FileName, str & vbCrLf, 1) = False Then Return False
             End If
             strTime = TimeString()
         Catch ex As Exception
@@ -69,7 +69,7 @@ Public Class FileIo
         End If
         Try
             If File.Exists(SaveFileName) = False Then      'converting file checking
-                DataWrite(SaveFileName, vbCrLf, 1)
+                If DataWrite(SaveFileName, vbCrLf, 1) = False Then Return False
             End If
         Catch ex As Exception
             Return False
@@ -147,7 +147,8 @@ Public Class FileIo
                     ElseIf strData(0) = "モニタ動作モード" Then
                         iErrRunFl = Convert.ToInt16(strData(1))
                     ElseIf strData(0) = "エラー停止モード" Then
-                        iErrStopFl = Convert.ToInt16(strData(1))
+                        ' SettingDataSave writes it as two hex digits.
+                        iErrStopFl = Convert.ToInt16(strData(1), 16)
                     ElseIf strData(0) = "ソレノイドモニタビット" Then
                         ' Val accepts the saved " &hXX" form with its leading space. A result
                         ' above 255 makes Convert.ToByte throw.
