@@ -63,9 +63,9 @@ Public Class IniData
         ' run first.
         IniFileName = MyPath & "SETTING.ini"
 
-        ' One Try covers the whole load. A value that fails conversion, such as "abc" or "-1" for
-        ' an unsigned field, stops every later key, unit and the COM section, without reporting an
-        ' error.
+        ' One Try covers the units. A value that fails conversion, such as "abc" or "-1" for an
+        ' unsigned field, stops every later key and unit, without reporting an error. The COM and
+        ' Folder sections have a Try of their own.
         Try
             '///スイッチモニター台数分 各パラメータ読込
             '//初期化第一引数でアレイの広さが判別できない為処理を一時的に変更　2015/02/13
@@ -148,6 +148,9 @@ Public Class IniData
                 End If
 
             Next
+        Catch ex As Exception
+        End Try
+        Try
 
             '///COMパラメータ読込///
             '///COMNo読込

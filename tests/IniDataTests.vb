@@ -55,7 +55,7 @@ Public Class IniDataTests
     End Sub
 
     <Fact>
-    Public Sub UnsetValuesKeepDefaultsAndABadValueEndsTheLoad()
+    Public Sub UnsetValuesKeepDefaultsAndABadValueEndsOnlyTheUnits()
         File.WriteAllText(IniFile, "[STS00]" & vbCrLf & "試験回数=none" & vbCrLf & "キー数=0" & vbCrLf & "Sol_mA=" & vbCrLf &
                           "打鍵頻度=2.5" & vbCrLf & "[STS01]" & vbCrLf & "SOL名称=CYLINDER" & vbCrLf & "試験回数=abc" & vbCrLf &
                           "キー数=4" & vbCrLf & "[COM]" & vbCrLf & "No=COM9" & vbCrLf)
@@ -69,7 +69,7 @@ Public Class IniDataTests
         Assert.Equal("CYLINDER", SwComPara(1).strSolName)
         Assert.Equal(8US, SwComPara(1).iKeyCt)
         Assert.Null(SwComPara(2))
-        Assert.Equal("COM1", ClsCom.com)
+        Assert.Equal("COM9", ClsCom.com)
     End Sub
 
 End Class
