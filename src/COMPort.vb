@@ -87,7 +87,6 @@ Public Class COMPort
     '**********************************************************************
     Public Function COM_Close(ByVal COMPort As SerialPort) As Boolean
         Dim tmpDate As Date
-        Dim tmpDate1 As Date
         Dim blRetu As Boolean
 
         ' DTR drops before the drain, even when the port is not open; SetDtr swallows any error.
@@ -97,7 +96,6 @@ Public Class COMPort
         Try
             If COMPort.IsOpen = True Then
                 tmpDate = Date.Now
-                tmpDate1 = Date.Now
                 ' Pending output is drained with no time limit; DoEvents keeps the window running
                 ' meanwhile.
                 Do While COMPort.BytesToWrite > 0
@@ -163,14 +161,12 @@ Public Class COMPort
         ' Returns 0 on a reply, 1 when the port is closed, the ERR_Flag value when it is non-zero,
         ' 2 when the write fails and 3 on a timeout.
         Dim tmpDate As Date
-        Dim tmpDate1 As Date
         Dim tmpTimeSpan As TimeSpan
         Dim iRet As Integer
 
         iRet = 0
 
         tmpDate = Date.Now
-        tmpDate1 = Date.Now
         iRet = 0
 
         rx = ""
@@ -201,7 +197,6 @@ Public Class COMPort
         End If
 
         tmpDate = Date.Now
-        tmpDate1 = Date.Now
         ' Use_Flag serialises exchanges, and the wait for it is bounded by ReadTimeout
         ' milliseconds. On timeout 3 is returned, and the exchange holding the flag keeps it, its
         ' MoniStr and its input.
@@ -298,12 +293,10 @@ Public Class COMPort
     '**********************************************************************
     Public Function RcvWait(ByRef rx As String) As Integer
         Dim tmpDate As Date
-        Dim tmpDate1 As Date
         Dim tmpTimeSpan As TimeSpan
         RcvWait = 0
         Try
             tmpDate = Date.Now
-            tmpDate1 = Date.Now
             ' Polls RcvOkFl while DoEvents keeps the window responsive. The limit is three
             ' ReadTimeouts: 500 ms gives 1500 ms.
             Do
@@ -381,7 +374,7 @@ Public Class COMPort
             For i = 0 To str.Length - 1
                 ' Convert.ToByte throws for a character above 255; the Catch then returns 0 and
                 ' leaves str unchanged.
-                SumBVal = CType(SumBVal + Convert.ToByte(str.Chars(i)), UInt16)
+                SumBVal = SumBVal + Convert.ToByte(str.Chars(i))
             Next
             bccans = SumBVal.ToString("X4")
             ' Mid$ from position 3 keeps the low byte of the four-digit sum. Example: "AB" sums to
@@ -404,7 +397,7 @@ Public Class COMPort
         bccans = ""
         Try
             For i = 0 To str.Length - 3
-                SumBVal = CType(SumBVal + Convert.ToByte(str.Chars(i)), UInt16)
+                SumBVal = SumBVal + Convert.ToByte(str.Chars(i))
             Next
             bccans = SumBVal.ToString("X4")
             ' After the loop i equals Length - 2, so the last two characters must equal the
@@ -465,13 +458,9 @@ Public Class COMPort
     ''' </summary>
     Public Sub Tx_restart()
 
-        Dim st As Integer
-
         If tx_len = 0 Then Exit Sub
 
         tx_ptr = 0
-
-        st = tx_len
 
     End Sub
 
@@ -488,9 +477,7 @@ Public Class COMPort
         '       受信データからテキストを作成する
         Const LF As Byte = &HAS
         Const CR As Byte = &HD
-        Const ETX As Byte = 3S
         Const ACK As Byte = 6S
-        Const DLE As Byte = &H10S
         Dim wk_st As Integer
         '
         '   PRG Start.act ---------------------------------------------------------------
@@ -564,7 +551,6 @@ Public Class COMPort
                                 End Try
                                 '                           分割転送データの処理
                                 Try
-                                    Dim sb As New StringBuilder()
                                     Form1.SetText(ClsData.strRx)
                                 Catch ex As Exception
                                     rx_len = 0
@@ -625,26 +611,20 @@ Public Class COMPort
             Dim i1 As UInt16       '加算用
             Dim i2 As UInt16       '加算用
             Dim i3 As String       '加算結果文字列
-            Dim kStr As String
             i1 = ClsData.RxBufs(0)
 
             ' The sum covers every stored byte except the two checksum characters; the CR or LF
             ' that ends a frame is never stored in RxBufs.
             For i2 = 1 To rx_len - 3
-                i1 = CType(i1 + ClsData.RxBufs(i2), UInt16)
+                i1 = i1 + ClsData.RxBufs(i2)
             Next
-
-            Try
-                kStr = System.Text.Encoding.UTF8.GetString(ClsData.RxBufs, 0, rx_len)
-            Catch
-            End Try
 
             ' Only the low byte of the sum is checked, so the trailer carries two hex digits.
             i1 = CType(i1 And &HFF, UInt16)
             ' After the loop i2 has stepped to rx_len - 2, so these are the last two stored
             ' characters, read as hex. Example: frame "AB83" has rx_len 4; 0x41 + 0x42 = 0x83,
             ' which matches "83".
-            i3 = Chr(ClsData.RxBufs(CInt(i2))) & Chr(ClsData.RxBufs(i2 + 1))
+            i3 = Chr(ClsData.RxBufs(i2)) & Chr(ClsData.RxBufs(i2 + 1))
             If i1 = Convert.ToUInt16(i3, 16) Then
                 Return True
             End If
@@ -771,7 +751,6 @@ Public Class COMPort
         Dim ptr As UInt16 = 0
         Dim sptr As UInt16 = 0
         Dim tempstr As String = ""
-        Dim rcnt As Integer
 
         Try
             ' Parse errors below are caught and end at the RcvOkFl test. A first field shorter
@@ -828,7 +807,6 @@ Public Class COMPort
             ElseIf rStr(0).Substring(0, 4) = "AMER" Then
                 'モニタ関連エラーアラーム情報
                 ' AMER1,20001234,00010001;　上4桁：電源のビット状況　下4桁：計装のビット状況　モニタのみなら上4桁は無し　エラーアラームは起動後発生時のみ諸電源のON/OFF入れなおしで更新
-                rcnt = 0
                 sptr = Convert.ToUInt16(rStr(0).Substring(4, rStr(0).Length - 4))
                 ' Only the first two hex digits of each field are used. Example:
                 ' "AMER1,20001234,00010001" stores 0x20 at MoniErrBit(1, 0) and 0x00 at
@@ -839,7 +817,6 @@ Public Class COMPort
             ElseIf rStr(0).Substring(0, 4) = "ASER" Then
                 'ソレノイドエラーアラーム情報
                 ' AMER1,20001234,00010001;　上4桁：電源のビット状況　下4桁：計装のビット状況　エラーアラームは起動後発生時のみ諸電源のON/OFF入れなおしで更新
-                rcnt = 0
                 sptr = Convert.ToUInt16(rStr(0).Substring(4, rStr(0).Length - 4))
                 ClsData.SolErrBit(sptr, 0) = Convert.ToByte(rStr(1).Substring(0, 2), 16)
                 ClsData.SolErrBit(sptr, 1) = Convert.ToByte(rStr(2).Substring(0, 2), 16)

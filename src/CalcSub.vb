@@ -188,7 +188,7 @@ Public Class CalcSub
             If ClsData.fSolMonV > SolVMoniMin Then
                 ClsData.fSolV = ClsData.fSolMonV
             Else
-                ClsData.fSolV = CSng(SolVMoniMin)
+                ClsData.fSolV = SolVMoniMin
             End If
             ' A cylinder keeps the limits set in LimitDataSet.
             If ClsData.strSolName = "CYLINDER" Then

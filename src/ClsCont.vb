@@ -74,13 +74,11 @@ Public Class ClsCont
         Dim xx As Integer
 
         Dim ret As Int16
-        Dim StTime As Date
         Dim EdTime As Date
 
 
         Dim wTime As System.TimeSpan
 
-        StTime = System.DateTime.Now() '制御開始時間
         EdTime = System.DateTime.Now()
         '通訊制御スレッドが二重起動した場合、自動終了
         If DoContMainFl <> 0 Then
@@ -578,13 +576,11 @@ Public Class ClsCont
         ' nonzero ParaJob result or exception returns 1.
         System.Threading.Monitor.Enter(Form1.Cont)
         Dim StrData As String
-        Dim xx As Integer
 
         StrData = ""
-        xx = 1
         Try
             StrData = ClsData.iKeyCt.ToString(ClsData.arrParaForm(6, 0))
-            If (ParaJob(6, xx, StrData)) Then
+            If (ParaJob(6, 1, StrData)) Then
                 Return 1
             End If
         Catch ex As Exception

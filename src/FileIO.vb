@@ -47,7 +47,6 @@ Public Class FileIo
     ''' its first line. strTime is refreshed on every successful call.
     ''' </summary>
     Public Function FileMake(ByRef FileName As String, ByVal str As String) As Boolean
-        Dim d As DateTime = DateTime.Now            'test flag
         Try
             If File.Exists(FileName) = False Then      'file make
                 If DataWrite(FileName, str & vbCrLf, 1) = False Then Return False

@@ -202,7 +202,6 @@ Public Class Form1
         Ini = New IniData
         WindowsTimer = New Windows.Forms.Timer()
         Init()          '動別ライン、初期化
-        Dim tmWind As Integer
         If File_.DirectryName <> "" Then
             ' Ensures a trailing backslash; an empty name is left empty.
             If File_.DirectryName.Substring(File_.DirectryName.Length - 1) <> "\" Then File_.DirectryName &= "\"
@@ -225,8 +224,7 @@ Public Class Form1
         IniPara()
         ' The timer starts only after IniPara has built the channel labels and tooltip, which the
         ' Tick handler reaches through SolDisplay and AllDisplay.
-        tmWind = 1000
-        WindowsTimer.Interval = tmWind
+        WindowsTimer.Interval = 1000
         WindowsTimer.Start()
 
         Try
@@ -396,7 +394,6 @@ Public Class Form1
     ''' </summary>
     Public Sub IniCom()
         Dim ComStDatTime As DateTime = DateTime.Now
-        Dim ComNowDatTime As DateTime = DateTime.Now
         Dim iSpaTime As TimeSpan
         For i = 0 To 15
             If SwComPara(i).ComNo <> "" Then
@@ -467,7 +464,6 @@ Public Class Form1
     End Sub
 
     Public Sub IniPara()      'データ初期化
-        Dim fname As String
 
         'ソレノイドNo選択、リレーチェック無
         If ClsData.strSolFileName = ClsData.strSolFileNames(3) Then ClsData.InterLockFl = 0
@@ -522,7 +518,6 @@ Public Class Form1
     'Return
     '   true:完了    false:失敗
     Public Function COM_Port_init() As Boolean
-        Dim Tx As String
         Dim ComStDatTime As DateTime = DateTime.Now
         Dim ComNowDatTime As DateTime = DateTime.Now
         Dim iSpaTime As TimeSpan
@@ -666,8 +661,6 @@ Public Class Form1
     End Sub
     '指定号機スイッチ 参加判定      0:参加無  0以上:号機No
     Public Function MoniEntryCheck(ByVal no As Integer) As Integer
-
-        Dim st As Integer = no \ 8
 
         ' Only bit (no Mod 8) of the byte MoniBit is tested, so channels 3 and 11 both use mask 8.
         ' Returns 1 when the bit is set, else 0.
@@ -882,8 +875,6 @@ Public Class Form1
 
     Private Sub WindowsTimer_Tick(sender As Object, e As EventArgs) Handles WindowsTimer.Tick
 
-        Const MonitorRate As Integer = 5
-
         ' With the 1000 ms interval set in Form1_Load, lRunEndTimer counts down in whole seconds.
         ' BtStop_Click waits for it to reach zero.
         If lRunEndTimer Then lRunEndTimer -= 1
@@ -892,7 +883,6 @@ Public Class Form1
         If WinTimerFl = 0 Then
             WinTimerFl = 1
             Try
-                Dim wkLife As Integer = ClsData.lLifeCt
                 EndDateTimeDisp()
                 ' StartDiEiFl records the last state applied to the buttons, so they are redrawn
                 ' only when the run state changes.
@@ -1159,7 +1149,6 @@ Public Class Form1
     'Rs受信のみ関数
     '========================================================
     Public Function RsReceive(COMPort As SerialPort, ByRef rx As String, del As String) As String
-        Dim ErrorFl As Integer
         Dim errSt As String
         Dim retFl As Integer = 0
         errSt = ""
@@ -1343,11 +1332,6 @@ Public Class Form1
 
     '===================スタート特殊
     Public Function ComStartReq() As Int32
-        Dim Tx As String
-        Dim rx As String                            '
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
-        Dim calErr As Integer
         Try
             Do While SeqContFl <> SeqCont.ComExit
                 DoEventsJob()
@@ -1403,11 +1387,6 @@ Public Class Form1
     End Function
     'エラークリア
     Public Function ComErrClr() As Int32
-        Dim Tx As String
-        Dim rx As String                            '
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
-        Dim calErr As Integer
         iComEntryFl = 1
 
         Try         'ソレノイドアラームクリア
@@ -1436,11 +1415,6 @@ Public Class Form1
 
     '- - - - - - - - - - - - - - - - - - - - - - - - - - -
     Public Function ComErrReq() As Int32
-        Dim Tx As String
-        Dim rx As String
-        Dim calErr As Integer                           '
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
         Try
             Do While SeqContFl <> SeqCont.ComExit
                 DoEventsJob()
@@ -1462,11 +1436,6 @@ Public Class Form1
     End Function
     Public Function ComErrCtJob(ByVal SendFl As Integer) As Int32
 
-        Dim Tx As String
-        Dim rx As String
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
-        Dim calErr As Integer
         Try         '号機エラーカウント足し込み
             Do While SeqContFl <> SeqCont.ComExit
                 DoEventsJob()
@@ -1485,12 +1454,6 @@ Public Class Form1
         Return 0
     End Function
     Public Function ComErrCtRead(ByVal no As UInt16) As Integer
-
-        Dim Tx As String
-        Dim rx As String
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
-        Dim calErr As Integer
 
         Try
             '無限Loop回避用
@@ -1513,15 +1476,9 @@ Public Class Form1
     End Function
     '===================No.3　号機スイッチ状態読込
     Public Function ComSvrq() As Integer
-        Dim Tx As String
         Dim rx As String
-        Dim MonVTx() As String
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
-        Dim calErr As Integer
         Dim MonErrTx() As String            'SOL エラーデータ
         Dim tmpData As UShort
-        Dim i As Integer
 
         rx = ""
         Try
@@ -1553,14 +1510,6 @@ Public Class Form1
         Return 0
     End Function
     Public Function ComSVer() As Integer
-        Dim Tx As String
-        Dim rx As String
-        Dim ErrVx() As String
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
-        Dim calErr As Integer
-        Dim MonErrTx() As String            'Solノイドエラーデータ
-        Dim tmpData As UShort
         Try
             Do While SeqContFl <> SeqCont.ComExit
                 DoEventsJob()
@@ -1582,11 +1531,6 @@ Public Class Form1
     '===================No.6　号機スイッチ状態読込
     Public Function ComAllRead() As Integer
 
-        Dim Tx As String
-        Dim rx As String
-        Dim ErrorNum As Int16
-        Dim ErrorFl As Int16
-        Dim calErr As Integer
         Try
             ' iComEntryFl is cleared on both paths. Returns 1 only on an exception, so a pass
             ' ended by ContCheck still returns 0.
@@ -1612,7 +1556,6 @@ Public Class Form1
     End Function
 
     Public Function CtClear() As String            '試験回数クリア後データ更新
-        Dim errSt As String = ""
         ' Reopen the port first when EI_Flag is off.
         If Not ClsData.EI_Flag Then
             If Not COM_Port_init() Then

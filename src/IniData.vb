@@ -52,7 +52,6 @@ Public Class IniData
     ''' </summary>
     Sub IniComLoad()
         Dim strVal As String = ""
-        Dim dataset As New DataSet
         Dim iSw As Integer
         Dim DSW As String
         Dim varstr As String() = Nothing
@@ -218,7 +217,6 @@ Public Class IniData
     Sub IniLoad()
         Dim strval As String = ""
         '/'/'//初期データーセット
-        Dim dataset As New DataSet
         '///CSV保存フォルダ///
         IniFileName = MyPath & "SETTING.ini"
 

@@ -256,7 +256,6 @@ l_end:
     End Function
 
     Public Function Make_log_Path() As String
-        Dim strPath As String = Application.ExecutablePath
 
         ' Example: for C:\Tools\STS\bin\a.exe, iRet is 9 and the first 12 characters give
         ' C:\Tools\STS, followed by \Log\. If there is no "\STS\" in the path, iRet is 0 and only
