@@ -608,24 +608,24 @@ Public Class COMPort
     '******************************************************************************************************
     Public Function RxCalc() As Boolean
         Try
-            Dim i1 As UInt16       '加算用
-            Dim i2 As UInt16       '加算用
-            Dim i3 As String       '加算結果文字列
-            i1 = ClsData.RxBufs(0)
+            Dim SumBVal As UInt16  '加算用
+            Dim i As UInt16
+            Dim bccans As String   '受信チェックサム文字列
+            SumBVal = ClsData.RxBufs(0)
 
             ' The sum covers every stored byte except the two checksum characters; the CR or LF
             ' that ends a frame is never stored in RxBufs.
-            For i2 = 1 To rx_len - 3
-                i1 = i1 + ClsData.RxBufs(i2)
+            For i = 1 To rx_len - 3
+                SumBVal = SumBVal + ClsData.RxBufs(i)
             Next
 
             ' Only the low byte of the sum is checked, so the trailer carries two hex digits.
-            i1 = CType(i1 And &HFF, UInt16)
-            ' After the loop i2 has stepped to rx_len - 2, so these are the last two stored
+            SumBVal = CType(SumBVal And &HFF, UInt16)
+            ' After the loop i has stepped to rx_len - 2, so these are the last two stored
             ' characters, read as hex. Example: frame "AB83" has rx_len 4; 0x41 + 0x42 = 0x83,
             ' which matches "83".
-            i3 = Chr(ClsData.RxBufs(i2)) & Chr(ClsData.RxBufs(i2 + 1))
-            If i1 = Convert.ToUInt16(i3, 16) Then
+            bccans = Chr(ClsData.RxBufs(i)) & Chr(ClsData.RxBufs(i + 1))
+            If SumBVal = Convert.ToUInt16(bccans, 16) Then
                 Return True
             End If
         Catch

@@ -62,7 +62,7 @@ Public Class Form1
     Public writeImageFlag As Integer = 0
     Public NowTime As DateTime     'タイマーによる現時刻
     Public MyPath As String  '実行ファイルパスを格納
-    Public BacEndkFl As Integer = 0     'アプリケーション終了中
+    Public BackEndFl As Integer = 0     'アプリケーション終了中
     Private strSleepEvent As String
     Public ThreadTimer As System.Threading.Timer
     Public ServerBaseTimer As System.Timers.Timer
@@ -549,7 +549,7 @@ Public Class Form1
             Loop
             If SeqContFl >= SeqCont.SeqErr Then Return False
         Catch ex As Exception
-            COM_OBJ.ComOnline = ComState.Ofline
+            COM_OBJ.ComOnline = ComState.Offline
             Return False
         End Try
         Return True
@@ -1135,7 +1135,7 @@ Public Class Form1
         ErrorFl = COM_OBJ.COM_Send_Receive(COMPort, tx, rx, del)
         If ErrorFl Then
             errSt &= "Sirial Interfase Error"
-            COM_OBJ.ComOnline = ComState.Ofline
+            COM_OBJ.ComOnline = ComState.Offline
             Return errSt            '送受信エラー
         End If
         If COM_OBJ.BccCheck(rx) Then

@@ -80,7 +80,6 @@ Module mdData
     '//COMPort.ComOnline / ComEnable
     Enum ComState As Integer
         Offline = 0
-        Ofline = 0
         Disable = 0
         Online = 1
     End Enum
