@@ -96,10 +96,10 @@ Public Class ClsCont
                 Select Case mdData.SeqContFl       '工程
                     ' State 0 is idle and does nothing until another state is written into
                     ' SeqContFl.
-                    Case 0
+                    Case SeqCont.SeqOff
                     ' State 30 is the explicit stop. It closes the port, clears the read-done flag
                     ' and returns to idle rather than to the reconnect path.
-                    Case 30     '通訊停止
+                    Case SeqCont.TimeWait     '通訊停止
                         Try
                             If mdData.ComCont.IsOpen = True Then
                                 mdData.ComCont.Close()
@@ -108,21 +108,21 @@ Public Class ClsCont
                         End Try
                         mdData.StReadFl = 0
                         COM_OBJ.ComOnline = 0
-                        mdData.SeqContFl = 0
+                        mdData.SeqContFl = SeqCont.SeqOff
                         EdTime = System.DateTime.Now() '制御開始時間
                     ' States 1 to 4 run once per connection: load port settings, open the port,
                     ' read the DIP switch, then read the start switch.
-                    Case 1      'COM読出し
+                    Case SeqCont.ComInit      'COM読出し
 
                         If COM_OBJ.Get_Com_Setting(mdData.ComContType, mdData.ComCont) = True Then
-                            mdData.SeqContFl = 2
+                            mdData.SeqContFl = SeqCont.ComEntry
                         Else
-                            mdData.SeqContFl = 90 'エラー
+                            mdData.SeqContFl = SeqCont.SeqErr 'エラー
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
                     ' The port is opened only if it is closed, so re-entering this state after a
                     ' partial failure does not raise on an already open port.
-                    Case 2      'COMセット
+                    Case SeqCont.ComEntry      'COMセット
                         Try
                             'COMポートが閉じている時
                             If mdData.ComCont.IsOpen = False Then
@@ -130,42 +130,42 @@ Public Class ClsCont
                             End If
                             mdData.SeqContFl = 3 '次へ
                         Catch ex As Exception
-                            mdData.SeqContFl = 90 'エラー 
+                            mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                         End Try
                         EdTime = System.DateTime.Now() '制御開始時間
                     Case 3      'ＤＳＷ読出し
                         ret = ComDSWReq()
                         If mdData.SeqContFl = 3 Then
                             If ret = 0 Then
-                                mdData.SeqContFl = 4 '次へ
+                                mdData.SeqContFl = SeqCont.ComStartCmd '次へ
                             ElseIf ret = 4 Then
                                 mdData.StReadFl = 0
-                                mdData.SeqContFl = 9
+                                mdData.SeqContFl = SeqCont.ComMoniJob
                             Else
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             End If
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
 
                     ' On success this goes straight to 51. EdTime is reset below, so 51 still
                     ' waits its 500 ms.
-                    Case 4      '起動スイッチ状態読出し要求
+                    Case SeqCont.ComStartCmd      '起動スイッチ状態読出し要求
                         ret = ComStartReq()
-                        If mdData.SeqContFl = 4 Then
+                        If mdData.SeqContFl = SeqCont.ComStartCmd Then
                             If ret = 0 Then
                                 mdData.SeqContFl = 51 '次へ
                             Else
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             End If
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
                     ' States 5 and 51 each wait 500 ms measured from EdTime. Example: 6 -> 7 -> 5
                     ' (500 ms) -> 51 (500 ms) -> 6 gives about 1 s between polling rounds, plus
                     ' link time.
-                    Case 5      '処理待ち
+                    Case SeqCont.ComExit      '処理待ち
                         wTime = System.DateTime.Now() - EdTime
                         If wTime.TotalMilliseconds > 500 Then
-                            If mdData.SeqContFl = 5 Then
+                            If mdData.SeqContFl = SeqCont.ComExit Then
                                 mdData.SeqContFl = 51 '次へ
                             End If
                             EdTime = System.DateTime.Now() '制御開始時間
@@ -189,7 +189,7 @@ Public Class ClsCont
                         ret = ComStartReq()
                         If mdData.SeqContFl = 6 Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                                 Exit Select
                             End If
                         Else
@@ -203,7 +203,7 @@ Public Class ClsCont
                         ret = ComCtReq()
                         If mdData.SeqContFl = 6 Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                                 Exit Select
                             End If
                         Else
@@ -214,7 +214,7 @@ Public Class ClsCont
                         ret = ComErrReq()
                         If mdData.SeqContFl = 6 Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                                 Exit Select
                             End If
                         Else
@@ -225,10 +225,10 @@ Public Class ClsCont
                         ret = ComSvrq()
                         If mdData.SeqContFl = 6 Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
                                 ' Only a round where all four reads succeed continues to state 7.
-                                mdData.SeqContFl = 7 '次へ
+                                mdData.SeqContFl = SeqCont.ComLifeCt '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
@@ -238,16 +238,16 @@ Public Class ClsCont
                     ' State 7 reads the counter again. It then returns to the wait loop, or to a
                     ' full reread in state 9 if the parameters have not been read since
                     ' connecting.
-                    Case 7      'スタートイベント発生
+                    Case SeqCont.ComLifeCt      'スタートイベント発生
                         'カウンタ読込み
                         ret = ComCtReq()
-                        If mdData.SeqContFl = 7 Then
+                        If mdData.SeqContFl = SeqCont.ComLifeCt Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                                 If mdData.StReadFl = 0 Then
-                                    mdData.SeqContFl = 9 '次へ
+                                    mdData.SeqContFl = SeqCont.ComMoniJob '次へ
                                 End If
                             End If
                         Else
@@ -262,9 +262,9 @@ Public Class ClsCont
                         ret = ComAllWr()
                         If mdData.SeqContFl = 8 Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
@@ -273,16 +273,16 @@ Public Class ClsCont
                         EdTime = System.DateTime.Now() '制御開始時間
                     ' State 9 is the full parameter read. On failure it moves to error only if
                     ' SeqContFl is still 9.
-                    Case 9      '書込み後読込み
+                    Case SeqCont.ComMoniJob      '書込み後読込み
 
                         ret = ComAllRead()
                         If ret <> 0 Then
-                            If mdData.SeqContFl = 9 Then
-                                mdData.SeqContFl = 90 'エラー 
+                            If mdData.SeqContFl = SeqCont.ComMoniJob Then
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             End If
                         Else
-                            If mdData.SeqContFl = 9 Then
-                                mdData.SeqContFl = 5 '次へ
+                            If mdData.SeqContFl = SeqCont.ComMoniJob Then
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                             ' StReadFl becomes 1 only after the first complete read on a
                             ' connection, and the screen is flagged once for it.
@@ -295,66 +295,66 @@ Public Class ClsCont
                         EdTime = System.DateTime.Now() '制御開始時間
                     ' States 10 to 22 are single requests. Each one goes back to wait state 5 on
                     ' success and to 90 on failure.
-                    Case 10     'カウンタクリア要求
+                    Case SeqCont.ComCtClr     'カウンタクリア要求
                         ret = CtClear()
-                        If mdData.SeqContFl = 10 Then
+                        If mdData.SeqContFl = SeqCont.ComCtClr Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
                             Exit Select
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 11     'エラークリア要求
+                    Case SeqCont.ComErrClr     'エラークリア要求
                         ret = ComErrClr()
-                        If mdData.SeqContFl = 11 Then
+                        If mdData.SeqContFl = SeqCont.ComErrClr Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
                             Exit Select
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 12     'エラー読込み要求
+                    Case SeqCont.ComErrReq     'エラー読込み要求
                         ret = ComErrReq()
-                        If mdData.SeqContFl = 12 Then
+                        If mdData.SeqContFl = SeqCont.ComErrReq Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
                             Exit Select
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 13     'エラーカウント
+                    Case SeqCont.ComErrCtr     'エラーカウント
                         ret = ComErrCtJob()
-                        If mdData.SeqContFl = 13 Then
+                        If mdData.SeqContFl = SeqCont.ComErrCtr Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
                             Exit Select
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 14     'モニタ要求
+                    Case SeqCont.ComMnEnb     'モニタ要求
                         '設定用
                         ret = ComMoniEnReq()
-                        If mdData.SeqContFl = 14 Then
+                        If mdData.SeqContFl = SeqCont.ComMnEnb Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
@@ -362,26 +362,26 @@ Public Class ClsCont
                         End If
 
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 15     'ソフト弁制御可能数要求
+                    Case SeqCont.ComEvMoni     'ソフト弁制御可能数要求
                         ret = ComSvrq()
-                        If mdData.SeqContFl = 15 Then
+                        If mdData.SeqContFl = SeqCont.ComEvMoni Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
                             Exit Select
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 16     'ソフトVer読込み
+                    Case SeqCont.ComPlVerChk     'ソフトVer読込み
                         ret = ComSVer()
-                        If mdData.SeqContFl = 16 Then
+                        If mdData.SeqContFl = SeqCont.ComPlVerChk Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
@@ -391,23 +391,23 @@ Public Class ClsCont
                     ' ParaJob 17 with "1" is the stop request and with "0" the start request.
                     ' Setting iStartFl to 1 is provisional, because ComStartReq then overwrites it
                     ' from the reported status.
-                    Case 17
+                    Case SeqCont.ComStop
                         'ストップ要求
                         '設定用
                         ret = ParaJob(17, 1, "1")
-                        If mdData.SeqContFl = 17 Then
+                        If mdData.SeqContFl = SeqCont.ComStop Then
                             If ret <> 0 Then
                                 ClsData.iStartFl = 0
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
                                 ClsData.iStartFl = 1
                                 'スイッチ状態読出し
                                 ret = ComStartReq()
-                                If mdData.SeqContFl = 17 Then
+                                If mdData.SeqContFl = SeqCont.ComStop Then
                                     If ret <> 0 Then
-                                        mdData.SeqContFl = 90 'エラー 
+                                        mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                                     Else
-                                        mdData.SeqContFl = 5
+                                        mdData.SeqContFl = SeqCont.ComExit
                                     End If
                                 Else
                                     EdTime = System.DateTime.Now() '?追加20190319
@@ -419,23 +419,23 @@ Public Class ClsCont
                             Exit Select
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 18
+                    Case SeqCont.ComStart
                         'スタート要求
                         '設定用
                         ret = ParaJob(17, 1, "0")
-                        If mdData.SeqContFl = 18 Then
+                        If mdData.SeqContFl = SeqCont.ComStart Then
                             If ret <> 0 Then
                                 ClsData.iStartFl = 0
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
                                 ClsData.iStartFl = 1
                                 'スイッチ状態読出し
                                 ret = ComStartReq()
-                                If mdData.SeqContFl = 18 Then
+                                If mdData.SeqContFl = SeqCont.ComStart Then
                                     If ret <> 0 Then
-                                        mdData.SeqContFl = 90 'エラー 
+                                        mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                                     Else
-                                        mdData.SeqContFl = 5
+                                        mdData.SeqContFl = SeqCont.ComExit
                                     End If
                                 Else
                                     EdTime = System.DateTime.Now() '?追加20190319
@@ -451,24 +451,24 @@ Public Class ClsCont
                         ret = ComKctSet()
                         If mdData.SeqContFl = 19 Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
                             Exit Select
                         End If
                         EdTime = System.DateTime.Now() '制御開始時間
-                    Case 20     'パラメータ受信
+                    Case SeqCont.IniParaRcv     'パラメータ受信
                         ' Read mode (fl = 0), so the argument is not sent. The reply character is
                         ' returned through the ByRef argument into mdData.ParaRcvFl.
                         ret = ParaJob(1, 0, mdData.ParaRcvFl)
-                        If mdData.SeqContFl = 20 Then
+                        If mdData.SeqContFl = SeqCont.IniParaRcv Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
@@ -495,9 +495,9 @@ Public Class ClsCont
                         Next
                         If mdData.SeqContFl = 21 Then
                             If SendError <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
@@ -511,9 +511,9 @@ Public Class ClsCont
                         ret = IniParaRcv() '初期パラメータ取得
                         If mdData.SeqContFl = 22 Then
                             If ret <> 0 Then
-                                mdData.SeqContFl = 90 'エラー 
+                                mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                mdData.SeqContFl = 5 '次へ
+                                mdData.SeqContFl = SeqCont.ComExit '次へ
                             End If
                         Else
                             EdTime = System.DateTime.Now() '?追加20190319
@@ -522,7 +522,7 @@ Public Class ClsCont
                         EdTime = System.DateTime.Now() '制御開始時間
                     ' Error path. The port is closed and StReadFl is cleared, so the next
                     ' connection forces a full parameter read before normal polling.
-                    Case 90     'エラー
+                    Case SeqCont.SeqErr     'エラー
                         Try
                             If mdData.ComCont.IsOpen = True Then
                                 mdData.ComCont.Close()
@@ -540,7 +540,7 @@ Public Class ClsCont
                     Case 91     '再接続待ち
                         wTime = System.DateTime.Now() - EdTime
                         If wTime.TotalMilliseconds > 5000 Then
-                            mdData.SeqContFl = 1
+                            mdData.SeqContFl = SeqCont.ComInit
                         End If
 
                 End Select

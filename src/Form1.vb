@@ -1118,7 +1118,7 @@ Public Class Form1
 
         If EndFl Then Return -1
         If SeqContFl = SeqCont.ComExit Then Return 0
-        If SeqContFl >= 90 Then Return -1
+        If SeqContFl >= SeqCont.SeqErr Then Return -1
         If SeqContFl = SeqCont.SeqOff Then SeqContFl = SeqCont.ComInit
         Return 1
     End Function
