@@ -830,17 +830,17 @@ Public Class COMPort
                 iDispChangeFl = 1
             ElseIf rStr(0).Substring(0, 4) = "AETP" Then
                 'エラー検出時の動作 iErrStopFl iErrStopFl,iErrJudgeCt,iContMode
-                If ClsData.iErrStopFl.ToString(ClsData.arrParaForm(20, 1)) <> rStr(0).Substring(4, rStr(0).Length - 4) Then
+                If ClsData.iErrStopFl.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1)) <> rStr(0).Substring(4, rStr(0).Length - 4) Then
                     ' The value is rewritten and the screen flagged only when its formatted text
                     ' differs from the reply; the new value is read as hex.
                     ClsData.iErrStopFl = Convert.ToUInt16(rStr(0).Substring(4, rStr(0).Length - 4), 16)
                     iDispChangeFl = 1
                 End If
-                If ClsData.iErrJudgeCt.ToString(ClsData.arrParaForm(20, 1)) <> rStr(1) Then
+                If ClsData.iErrJudgeCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1)) <> rStr(1) Then
                     ClsData.iErrJudgeCt = Convert.ToUInt16(rStr(1).Substring(0, 2), 16)
                     iDispChangeFl = 1
                 End If
-                If ClsData.iContMode.ToString(ClsData.arrParaForm(20, 1)) <> rStr(2) Then
+                If ClsData.iContMode.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1)) <> rStr(2) Then
                     ClsData.iContMode = Convert.ToUInt16(rStr(2).Substring(0, 2), 16)
                     iDispChangeFl = 1
                 End If
@@ -849,7 +849,7 @@ Public Class COMPort
                 'AECT1,1234567890;　回数
                 sptr = Convert.ToUInt16(rStr(0).Substring(4, rStr(0).Length - 4))
                 ' Example: "AECT1,1234567890" sets lErrCt(1) to 1234567890, which fits UInt32.
-                If ClsData.lErrCt(sptr).ToString(ClsData.arrParaForm(21, 0)) <> rStr(1) Then
+                If ClsData.lErrCt(sptr).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SECT, 0)) <> rStr(1) Then
                     ClsData.lErrCt(sptr) = Convert.ToUInt32(rStr(1))
                     iDispChangeFl = 1
                 End If

@@ -394,7 +394,7 @@ Public Class ClsCont
                     Case SeqCont.ComStop
                         'ストップ要求
                         '設定用
-                        ret = ParaJob(17, 1, "1")
+                        ret = ParaJob(DtCnst.NoCommand.SRUN, 1, "1")
                         If mdData.SeqContFl = SeqCont.ComStop Then
                             If ret <> 0 Then
                                 ClsData.iStartFl = 0
@@ -422,7 +422,7 @@ Public Class ClsCont
                     Case SeqCont.ComStart
                         'スタート要求
                         '設定用
-                        ret = ParaJob(17, 1, "0")
+                        ret = ParaJob(DtCnst.NoCommand.SRUN, 1, "0")
                         If mdData.SeqContFl = SeqCont.ComStart Then
                             If ret <> 0 Then
                                 ClsData.iStartFl = 0
@@ -463,7 +463,7 @@ Public Class ClsCont
                     Case SeqCont.IniParaRcv     'パラメータ受信
                         ' Read mode (fl = 0), so the argument is not sent. The reply character is
                         ' returned through the ByRef argument into mdData.ParaRcvFl.
-                        ret = ParaJob(1, 0, mdData.ParaRcvFl)
+                        ret = ParaJob(DtCnst.NoCommand.SPARA, 0, mdData.ParaRcvFl)
                         If mdData.SeqContFl = SeqCont.IniParaRcv Then
                             If ret <> 0 Then
                                 mdData.SeqContFl = SeqCont.SeqErr 'エラー 
@@ -485,8 +485,8 @@ Public Class ClsCont
                         ' stopping at the first one. All units are tried before the step is
                         ' judged, and the replies are discarded.
                         For xx = 0 To ClsData.iSolUnit - 1
-                            StrData = xx.ToString(ClsData.arrParaForm(15, 0)) & ",?"
-                            ret = ParaJob(15, 0, StrData)
+                            StrData = xx.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMEN, 0)) & ",?"
+                            ret = ParaJob(DtCnst.NoCommand.SMEN, 0, StrData)
                             If mdData.SeqContFl = 21 Then
                                 If ret <> 0 Then
                                     SendError += 1
@@ -579,8 +579,8 @@ Public Class ClsCont
 
         StrData = ""
         Try
-            StrData = ClsData.iKeyCt.ToString(ClsData.arrParaForm(6, 0))
-            If (ParaJob(6, 1, StrData)) Then
+            StrData = ClsData.iKeyCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SKCT, 0))
+            If (ParaJob(DtCnst.NoCommand.SKCT, 1, StrData)) Then
                 Return 1
             End If
         Catch ex As Exception
@@ -625,7 +625,7 @@ Public Class ClsCont
         Dim StatusWk As String
         StatusWk = ""
         Try
-            If ParaJob(18, 0, StatusWk) Then
+            If ParaJob(DtCnst.NoCommand.SST, 0, StatusWk) Then
                 Return 1
             End If
             StateToInteger(StatusWk)
@@ -660,7 +660,7 @@ Public Class ClsCont
         Dim StrParaTemp As String = ""
 
 
-        iParaTemp = ParaJob(5, 0, StrParaTemp)
+        iParaTemp = ParaJob(DtCnst.NoCommand.SRCT, 0, StrParaTemp)
         If iParaTemp <> 0 Then
             ' A failed counter read also clears iStartFl. A non-numeric reply throws out of this
             ' function to the caller's handler.
@@ -682,7 +682,7 @@ Public Class ClsCont
         VerWork = ""
 
         Try
-            If ParaJob(24, 0, VerWork) Then
+            If ParaJob(DtCnst.NoCommand.SVER, 0, VerWork) Then
                 Return 1
             End If
             ' ParaJob 24 already dropped the first 4 and last 3 characters of the reply. This
@@ -708,16 +708,16 @@ Public Class ClsCont
 
             ' Read request for unit 0 only. The ",?" suffix replaces the bare "?" in ParaJob case
             ' 15.
-            StrData = (0).ToString(ClsData.arrParaForm(15, 0)) & ",?"
+            StrData = (0).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMEN, 0)) & ",?"
 
-            If (ParaJob(15, 0, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SMEN, 0, StrData)) Then
                 Return 1
             End If
             Dim Rx() As String
             Rx = Split(StrData, ",")
             ' Field 1 of the reply is compared with MoniBit as text. A difference only raises the
             ' screen flag and leaves MoniBit unchanged here.
-            If ClsData.MoniBit.ToString(ClsData.arrParaForm(15, 1)) <> Rx(1) Then
+            If ClsData.MoniBit.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMEN, 1)) <> Rx(1) Then
                 mdData.iDispChangeFl = 1
             End If
         Catch ex As Exception
@@ -745,9 +745,9 @@ Public Class ClsCont
             xx = 0
             ' Write mode (Fl = 1) for unit 0 with both bytes "00". The reply carries the bits the
             ' controller now reports.
-            StrData = xx.ToString(ClsData.arrParaForm(16, 0)) & ",00,00"
+            StrData = xx.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMER, 0)) & ",00,00"
 
-            If (ParaJob(16, Fl, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SMER, Fl, StrData)) Then
                 Return 1
             Else
                 Dim Rx() As String
@@ -764,8 +764,8 @@ Public Class ClsCont
             End If
             xx = 0
             ' Same clear for command 19. The reply updates SolErrBit instead of MoniErrBit.
-            StrData = xx.ToString(ClsData.arrParaForm(19, 0)) & ",00,00"
-            If (ParaJob(19, Fl, StrData)) Then
+            StrData = xx.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SSER, 0)) & ",00,00"
+            If (ParaJob(DtCnst.NoCommand.SSER, Fl, StrData)) Then
                 Return 1
             Else
                 Dim Rx() As String
@@ -799,9 +799,9 @@ Public Class ClsCont
         Try
             For xx = 0 To ClsData.iSolUnit - 1
 
-                StrData = xx.ToString(ClsData.arrParaForm(16, 0)) & ",?"
+                StrData = xx.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMER, 0)) & ",?"
 
-                If (ParaJob(16, 0, StrData)) Then
+                If (ParaJob(DtCnst.NoCommand.SMER, 0, StrData)) Then
                     Return 1
                 Else
                     Dim Rx() As String
@@ -817,9 +817,9 @@ Public Class ClsCont
                 End If
             Next
             For xx = 0 To ClsData.iSolUnit - 1
-                StrData = xx.ToString(ClsData.arrParaForm(19, 0)) & ",?"
+                StrData = xx.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SSER, 0)) & ",?"
 
-                If (ParaJob(19, 0, StrData)) Then
+                If (ParaJob(DtCnst.NoCommand.SSER, 0, StrData)) Then
                     Return 1
                 Else
                     Dim Rx() As String
@@ -906,9 +906,9 @@ Public Class ClsCont
 
             ' The index is formatted with arrParaForm(21, 0) and followed by ",?", which replaces
             ' the bare "?" in ParaJob case 21.
-            StrData = no.ToString(ClsData.arrParaForm(21, 0)) & ",?"
+            StrData = no.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SECT, 0)) & ",?"
 
-            iParaTemp = ParaJob(21, 0, StrData)
+            iParaTemp = ParaJob(DtCnst.NoCommand.SECT, 0, StrData)
 
 
             If iParaTemp <> 0 Then
@@ -917,7 +917,7 @@ Public Class ClsCont
                 Rx = Split(StrData, ",")
                 ' Only the first 8 characters of field 1 are compared and parsed. Any characters
                 ' after the eighth are ignored.
-                If ClsData.lErrCt(no).ToString(ClsData.arrParaForm(21, 0)) <> Rx(1).Substring(0, 8) Then
+                If ClsData.lErrCt(no).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SECT, 0)) <> Rx(1).Substring(0, 8) Then
                     ClsData.lErrCt(no) = Convert.ToUInt32(Rx(1).Substring(0, 8))
                     mdData.iDispChangeFl = 1
                 End If
@@ -940,9 +940,9 @@ Public Class ClsCont
         StrData = ""
         Try
             ' The value is read from field 0 of the 6 characters ParaJob returns.
-            StrData = (0).ToString(ClsData.arrParaForm(22, 0))
+            StrData = (0).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SVRQ, 0))
 
-            iParaTemp = ParaJob(22, 0, StrData)
+            iParaTemp = ParaJob(DtCnst.NoCommand.SVRQ, 0, StrData)
 
             If iParaTemp <> 0 Then
                 Return 1
@@ -974,7 +974,7 @@ Public Class ClsCont
         Try
             ' Returns 4 from ParaJob unchanged when the switch value changed. State 3 depends on
             ' that code.
-            iParaTemp = ParaJob(23, Fl, StatusWk)
+            iParaTemp = ParaJob(DtCnst.NoCommand.SDSW, Fl, StatusWk)
             If iParaTemp <> 0 Then
                 Return iParaTemp
             End If
@@ -1013,50 +1013,50 @@ Public Class ClsCont
             End If
 
             '記録予定カウント読込み要求
-            StrData = ClsData.lPresetCt.ToString(ClsData.arrParaForm(4, 0))
+            StrData = ClsData.lPresetCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SPCT, 0))
             ' Any nonzero result aborts the whole read with 1. The parameters read so far stay
             ' updated.
-            If (ParaJob(4, Fl, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SPCT, Fl, StrData)) Then
                 Return 1
             End If
 
             ' Values are compared as formatted text. A reply that formats the same as the stored
             ' value causes no update and no refresh.
-            If ClsData.lPresetCt.ToString(ClsData.arrParaForm(4, 0)) <> StrData Then
+            If ClsData.lPresetCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SPCT, 0)) <> StrData Then
                 ClsData.lPresetCt = Convert.ToUInt32(StrData)
                 mdData.iDispChangeFl = 1
             End If
 
 
             'キー数読込み要求
-            StrData = ClsData.iKeyCt.ToString(ClsData.arrParaForm(6, 0))
-            If (ParaJob(6, Fl, StrData)) Then
+            StrData = ClsData.iKeyCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SKCT, 0))
+            If (ParaJob(DtCnst.NoCommand.SKCT, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.iKeyCt.ToString(ClsData.arrParaForm(6, 0)) <> StrData Then '制御キー数
+            If ClsData.iKeyCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SKCT, 0)) <> StrData Then '制御キー数
                 ClsData.iKeyCt = Convert.ToUInt16(StrData)
                 mdData.iDispChangeFl = 1
             End If
 
             '倍制御中読込み要求
-            StrData = ClsData.iMultKeyMode.ToString(ClsData.arrParaForm(13, 0))
-            If (ParaJob(13, Fl, StrData)) Then
+            StrData = ClsData.iMultKeyMode.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SDM, 0))
+            If (ParaJob(DtCnst.NoCommand.SDM, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.iMultKeyMode.ToString(ClsData.arrParaForm(13, 0)) <> StrData Then '倍制御中
+            If ClsData.iMultKeyMode.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SDM, 0)) <> StrData Then '倍制御中
                 ClsData.iMultKeyMode = Convert.ToUInt16(StrData)
                 mdData.iDispChangeFl = 1
             End If
 
             '自動モニタースイッチ要求
-            StrData = ClsData.iSwMoniFl.ToString(ClsData.arrParaForm(14, 0))
-            If (ParaJob(14, Fl, StrData)) Then
+            StrData = ClsData.iSwMoniFl.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMON, 0))
+            If (ParaJob(DtCnst.NoCommand.SMON, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.iSwMoniFl.ToString(ClsData.arrParaForm(14, 0)) <> StrData Then '自動モニタースイッチ
+            If ClsData.iSwMoniFl.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMON, 0)) <> StrData Then '自動モニタースイッチ
                 ClsData.iSwMoniFl = Convert.ToUInt16(StrData)
                 mdData.iDispChangeFl = 1
             End If
@@ -1065,36 +1065,36 @@ Public Class ClsCont
             ComMoniEnReq()
 
             'オン時間読込み要求
-            StrData = (ClsData.fSolOnTime * 1000).ToString(ClsData.arrParaForm(7, 0))
+            StrData = (ClsData.fSolOnTime * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SON, 0))
             ' Times are stored in seconds and exchanged in milliseconds. Example: 0.25 s is
             ' formatted from 250.
-            If (ParaJob(7, Fl, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SON, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.fSolOnTime.ToString(ClsData.arrParaForm(7, 1)) <> StrData Then
+            If ClsData.fSolOnTime.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SON, 1)) <> StrData Then
                 ClsData.fSolOnTime = Convert.ToSingle(StrData)
                 mdData.iDispChangeFl = 1
             End If
 
             'オフ時間読込み要求
-            StrData = (ClsData.fSolOffTime * 1000).ToString(ClsData.arrParaForm(8, 0))
-            If (ParaJob(8, Fl, StrData)) Then
+            StrData = (ClsData.fSolOffTime * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SOF, 0))
+            If (ParaJob(DtCnst.NoCommand.SOF, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.fSolOffTime.ToString(ClsData.arrParaForm(8, 1)) <> StrData Then
+            If ClsData.fSolOffTime.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SOF, 1)) <> StrData Then
                 ClsData.fSolOffTime = Convert.ToSingle(StrData)
                 mdData.iDispChangeFl = 1
             End If
 
             'バックフロー設定時間要求
-            StrData = (ClsData.fSolA * 1000).ToString(ClsData.arrParaForm(11, 0))
-            If (ParaJob(11, Fl, StrData)) Then
+            StrData = (ClsData.fSolA * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SA, 0))
+            If (ParaJob(DtCnst.NoCommand.SA, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.fSolA.ToString(ClsData.arrParaForm(11, 1)) <> StrData Then
+            If ClsData.fSolA.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SA, 1)) <> StrData Then
                 ClsData.fSolA = Convert.ToSingle(StrData)
                 ' The derived value in Form1.Calc is recomputed only when fSolA actually changes.
                 Form1.Calc.SolAToN()
@@ -1102,12 +1102,12 @@ Public Class ClsCont
             End If
 
             'ソフト弁繰り返し回数要求
-            StrData = (ClsData.fSolR.ToString(ClsData.arrParaForm(10, 0)))
-            If (ParaJob(10, Fl, StrData)) Then
+            StrData = (ClsData.fSolR.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SRES, 0)))
+            If (ParaJob(DtCnst.NoCommand.SRES, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.fSolR.ToString(ClsData.arrParaForm(10, 0)) <> StrData Then
+            If ClsData.fSolR.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SRES, 0)) <> StrData Then
                 ClsData.fSolR = Convert.ToSingle(StrData)
                 mdData.iDispChangeFl = 1
             End If
@@ -1115,37 +1115,37 @@ Public Class ClsCont
             ' iErrStopFl 5, iErrJudgeCt 3 and iContMode 1.
             StrData = ""
             'エラー停止モード、エラー制御連続回数、エラー判定カウント数
-            If (ParaJob(20, Fl, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SETP, Fl, StrData)) Then
                 Return 1
             End If
             Dim Rx() As String
             Rx = Split(StrData, ",")
 
-            If ClsData.iErrStopFl.ToString(ClsData.arrParaForm(20, 1)) <> Rx(0).Substring(0, 2) Then
+            If ClsData.iErrStopFl.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1)) <> Rx(0).Substring(0, 2) Then
                 ClsData.iErrStopFl = Convert.ToUInt16(Rx(0), 16)
                 mdData.iDispChangeFl = 1
             End If
 
-            If ClsData.iErrJudgeCt.ToString(ClsData.arrParaForm(20, 1)) <> Rx(1).Substring(0, 2) Then
+            If ClsData.iErrJudgeCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1)) <> Rx(1).Substring(0, 2) Then
                 ClsData.iErrJudgeCt = Convert.ToUInt16(Rx(1), 16)
                 mdData.iDispChangeFl = 1
             End If
 
-            If ClsData.iContMode.ToString(ClsData.arrParaForm(20, 1)) <> Rx(2).Substring(0, 2) Then
+            If ClsData.iContMode.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1)) <> Rx(2).Substring(0, 2) Then
                 ClsData.iContMode = Convert.ToUInt16(Rx(2), 16)
                 mdData.iDispChangeFl = 1
             End If
 
 
             'CPS(サイクルタイム)秒：１秒に動作する回数
-            StrData = (ClsData.fSolCyTime * 1000).ToString(ClsData.arrParaForm(9, 0))
+            StrData = (ClsData.fSolCyTime * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SCYT, 0))
             ' The cycle time comes back in seconds. Example: 1.5 s gives fCountPSec 1 / 1.5 =
             ' 0.666, shown as "0.7".
-            If (ParaJob(9, Fl, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SCYT, Fl, StrData)) Then
                 Return 1
             End If
 
-            If ClsData.fSolCyTime.ToString(ClsData.arrParaForm(9, 1)) <> StrData Then
+            If ClsData.fSolCyTime.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SCYT, 1)) <> StrData Then
                 ClsData.fSolCyTime = Convert.ToSingle(StrData)
                 ClsData.fCountPSec = (1 / ClsData.fSolCyTime).ToString("0.0")
                 mdData.iDispChangeFl = 1
@@ -1179,8 +1179,8 @@ Public Class ClsCont
 
         ' Write mode (fl = 1). The text in arrParaForm(5, 0) is sent as the payload. lLifeCt is
         ' zeroed only after the request succeeds.
-        StrData = ClsData.arrParaForm(5, 0)
-        If (ParaJob(5, 1, StrData)) Then 'カウンタクリア
+        StrData = ClsData.arrParaForm(DtCnst.NoCommand.SRCT, 0)
+        If (ParaJob(DtCnst.NoCommand.SRCT, 1, StrData)) Then 'カウンタクリア
             Return 1
         End If
 
@@ -1206,9 +1206,9 @@ Public Class ClsCont
         Try
 
             ' Read mode, so the preformatted value is not sent.
-            StrData = ClsData.iSolUnit.ToString(ClsData.arrParaForm(3, 0))
+            StrData = ClsData.iSolUnit.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SUNIT, 0))
             'ソレノイドユニット数読込み要求
-            ret = ParaJob(3, Fl, StrData)
+            ret = ParaJob(DtCnst.NoCommand.SUNIT, Fl, StrData)
 
             ' ParaJob returns 4 when the reported unit count differs from iSolUnit. The new count
             ' is adopted, and any other nonzero result fails.
@@ -1262,7 +1262,7 @@ Public Class ClsCont
                 End If
             End If
             Select Case no
-                Case 1 'Set
+                Case DtCnst.NoCommand.SPARA 'Set
                     If fl <> 0 Then '読込みでない場合
                         Commnd = Commnd + para
                     End If
@@ -1295,7 +1295,7 @@ Public Class ClsCont
                     ' name.
                     para = Mid(RtStr, ClsData.arrCommand(no).Length + 1, 1)
 
-                Case 2
+                Case DtCnst.NoCommand.SWR
 
                     If fl <> 0 Then
                         ' Writing always appends "1", whatever para holds. The "1" passed by
@@ -1324,7 +1324,7 @@ Public Class ClsCont
 
                     para = Mid(RtStr, 4, 1)
 
-                Case 3
+                Case DtCnst.NoCommand.SUNIT
 
                     ' Read-only command. A write request returns 0 without sending anything.
                     If fl <> 0 Then
@@ -1357,7 +1357,7 @@ Public Class ClsCont
                         Return 4
                     End If
 
-                Case 4
+                Case DtCnst.NoCommand.SPCT
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1385,7 +1385,7 @@ Public Class ClsCont
                     If fl = 0 Then
                         para = data.ToString(ClsData.arrParaForm(no, 1))
                     End If
-                Case 5
+                Case DtCnst.NoCommand.SRCT
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1419,7 +1419,7 @@ Public Class ClsCont
                         para = data.ToString(ClsData.arrParaForm(no, 1))
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 6
+                Case DtCnst.NoCommand.SKCT
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1454,7 +1454,7 @@ Public Class ClsCont
                     End If
                     '-----End------------------------------------------------------------------------
 
-                Case 7 'オン時間
+                Case DtCnst.NoCommand.SON 'オン時間
 
                     If fl <> 0 Then
                         Commnd = Commnd + para
@@ -1491,7 +1491,7 @@ Public Class ClsCont
                         para = datafloat.ToString(ClsData.arrParaForm(no, 1))
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 8 'オフ時間
+                Case DtCnst.NoCommand.SOF 'オフ時間
 
                     If fl <> 0 Then
                         Commnd = Commnd + para
@@ -1526,7 +1526,7 @@ Public Class ClsCont
                         para = datafloat.ToString(ClsData.arrParaForm(no, 1))
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 9 'サイクルタイム
+                Case DtCnst.NoCommand.SCYT 'サイクルタイム
 
                     If fl <> 0 Then
                         Commnd = Commnd + para
@@ -1562,7 +1562,7 @@ Public Class ClsCont
                         para = datafloat.ToString(ClsData.arrParaForm(no, 1))
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 10
+                Case DtCnst.NoCommand.SRES
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1596,7 +1596,7 @@ Public Class ClsCont
                         para = datafloat.ToString("000")
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 11 'バックフロー設定時間
+                Case DtCnst.NoCommand.SA 'バックフロー設定時間
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1630,7 +1630,7 @@ Public Class ClsCont
                         para = datafloat.ToString("0.000")
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 13
+                Case DtCnst.NoCommand.SDM
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1662,7 +1662,7 @@ Public Class ClsCont
                         para = data.ToString(ClsData.arrParaForm(no, 1))
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 14 '自動モニタースイッチ
+                Case DtCnst.NoCommand.SMON '自動モニタースイッチ
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1694,7 +1694,7 @@ Public Class ClsCont
                     Else
                         para = data.ToString(ClsData.arrParaForm(no, 1))
                     End If
-                Case 15 'モニター有効・禁止
+                Case DtCnst.NoCommand.SMEN 'モニター有効・禁止
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     Else
@@ -1726,7 +1726,7 @@ Public Class ClsCont
                     Else
                         para = StWk
                     End If
-                Case 16 'エラーカウントクリア（エラーポートごと）,エラーカウント読込み（単数）ﾎﾟｰﾄエラー
+                Case DtCnst.NoCommand.SMER 'エラーカウントクリア（エラーポートごと）,エラーカウント読込み（単数）ﾎﾟｰﾄエラー
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     Else
@@ -1762,7 +1762,7 @@ Public Class ClsCont
                         para = StWk
                     End If
 
-                Case 19 'エラーカウントクリア（エラーソレノイドごと）,エラーカウント読込み（単数）ｿﾚﾉｲﾄﾞｴﾗｰ
+                Case DtCnst.NoCommand.SSER 'エラーカウントクリア（エラーソレノイドごと）,エラーカウント読込み（単数）ｿﾚﾉｲﾄﾞｴﾗｰ
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     Else
@@ -1797,7 +1797,7 @@ Public Class ClsCont
                         para = StWk
                     End If
                     '-----End------------------------------------------------------------------------
-                Case 17
+                Case DtCnst.NoCommand.SRUN
 
                     If fl <> 0 Then
                         Commnd = Commnd + para
@@ -1833,7 +1833,7 @@ Public Class ClsCont
                         ClsData.iStartFl = data
                     End If
 
-                Case 18
+                Case DtCnst.NoCommand.SST
 
                     If fl <> 0 Then
                         Commnd = Commnd + para
@@ -1857,7 +1857,7 @@ Public Class ClsCont
                     ' the command name.
                     para = Mid(RtStr, ClsData.arrCommand(no).Length + 1, 1)
 
-                Case 20
+                Case DtCnst.NoCommand.SETP
 
                     If fl <> 0 Then
                         Commnd = Commnd + para
@@ -1890,7 +1890,7 @@ Public Class ClsCont
                         para = StWk
                     End If
 
-                Case 21 'エラーカウント読込み（複数）ﾎﾟｰﾄエラー,その他
+                Case DtCnst.NoCommand.SECT 'エラーカウント読込み（複数）ﾎﾟｰﾄエラー,その他
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     Else
@@ -1919,7 +1919,7 @@ Public Class ClsCont
                     ' controller names.
                     no = Convert.ToUInt16(ArrayData(0).Substring(4, ArrayData(0).Length - 4))
 
-                    If ClsData.lErrCt(no).ToString(ClsData.arrParaForm(21, 0)) <> ArrayData(1) Then
+                    If ClsData.lErrCt(no).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SECT, 0)) <> ArrayData(1) Then
                         ' Eight decimal digits, the checksum after them left out, as ComErrCtRead
                         ' reads them. Example: "00000031" gives 31.
                         ClsData.lErrCt(no) = Convert.ToUInt32(ArrayData(1).Substring(0, 8))
@@ -1927,7 +1927,7 @@ Public Class ClsCont
                     End If
                     para = RtStr
 
-                Case 22 'ソフト弁制御可能数要求
+                Case DtCnst.NoCommand.SVRQ 'ソフト弁制御可能数要求
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1948,7 +1948,7 @@ Public Class ClsCont
                     ' No echo check. Returns the six characters at 0-based positions 4 to 9.
                     para = RtStr.Substring(4, 6)
 
-                Case 24 'ソフトVer読込み
+                Case DtCnst.NoCommand.SVER 'ソフトVer読込み
                     If fl <> 0 Then
                         Commnd = Commnd + para
                     End If
@@ -1969,7 +1969,7 @@ Public Class ClsCont
                     ' Drops the first 4 and the last 3 characters of the reply.
                     para = RtStr.Substring(4, RtStr.Length - 5 - 2)
 
-                Case 23 'ＤＳＷの状態を読込む
+                Case DtCnst.NoCommand.SDSW 'ＤＳＷの状態を読込む
                     ' Read-only command. A write request returns 0 without sending anything.
                     If fl <> 0 Then
                         Return Err
@@ -2045,84 +2045,84 @@ Public Class ClsCont
             End If
 
             '記録予定カウント書込み要求
-            StrData = (ClsData.lPresetCt.ToString(ClsData.arrParaForm(4, 0)))
+            StrData = (ClsData.lPresetCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SPCT, 0)))
             ' Write order: preset, key count, multi mode, monitor switch, monitor enable, on,
             ' cycle, off, backflow, repeat, error modes, then start. The first failure stops the
             ' sequence, and the writes already made stay in the controller.
-            If (ParaJob(4, Fl, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SPCT, Fl, StrData)) Then
                 Return 1
             End If
 
             'キー数書込み要求
-            StrData = (ClsData.iKeyCt.ToString(ClsData.arrParaForm(6, 0)))
-            If (ParaJob(6, Fl, StrData)) Then
+            StrData = (ClsData.iKeyCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SKCT, 0)))
+            If (ParaJob(DtCnst.NoCommand.SKCT, Fl, StrData)) Then
                 Return 1
             End If
 
             '倍制御中書込み要求
-            StrData = (ClsData.iMultKeyMode.ToString(ClsData.arrParaForm(13, 0)))
-            If (ParaJob(13, Fl, StrData)) Then
+            StrData = (ClsData.iMultKeyMode.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SDM, 0)))
+            If (ParaJob(DtCnst.NoCommand.SDM, Fl, StrData)) Then
                 Return 1
             End If
 
             '自動モニタースイッチ要求
-            StrData = (ClsData.iSwMoniFl.ToString(ClsData.arrParaForm(14, 0)))
-            If (ParaJob(14, Fl, StrData)) Then
+            StrData = (ClsData.iSwMoniFl.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMON, 0)))
+            If (ParaJob(DtCnst.NoCommand.SMON, Fl, StrData)) Then
                 Return 1
             End If
 
             'モニタ有効・禁止要求
             No = (0)
             ' Unit 0 index, a comma, then MoniBit, in the same layout that case 15 returns.
-            StrData = No.ToString(ClsData.arrParaForm(15, 0)) & "," & ClsData.MoniBit.ToString(ClsData.arrParaForm(15, 1))
-            If (ParaJob(15, Fl, StrData)) Then
+            StrData = No.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMEN, 0)) & "," & ClsData.MoniBit.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SMEN, 1))
+            If (ParaJob(DtCnst.NoCommand.SMEN, Fl, StrData)) Then
                 Return 1
             End If
 
 
             'オン時間書込み要求
-            StrData = (ClsData.fSolOnTime * 1000).ToString(ClsData.arrParaForm(7, 0))
-            If (ParaJob(7, Fl, StrData)) Then
+            StrData = (ClsData.fSolOnTime * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SON, 0))
+            If (ParaJob(DtCnst.NoCommand.SON, Fl, StrData)) Then
                 Return 1
             End If
 
             'CPS(サイクルタイム)秒：１秒に動作する回数
-            StrData = (ClsData.fSolCyTime * 1000).ToString(ClsData.arrParaForm(9, 0))
-            If (ParaJob(9, Fl, StrData)) Then
+            StrData = (ClsData.fSolCyTime * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SCYT, 0))
+            If (ParaJob(DtCnst.NoCommand.SCYT, Fl, StrData)) Then
                 Return 1
             End If
 
             'オフ時間書込み要求
-            StrData = (ClsData.fSolOffTime * 1000).ToString(ClsData.arrParaForm(8, 0))
-            If (ParaJob(8, Fl, StrData)) Then
+            StrData = (ClsData.fSolOffTime * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SOF, 0))
+            If (ParaJob(DtCnst.NoCommand.SOF, Fl, StrData)) Then
                 Return 1
             End If
 
             'バックフロー設定時間書込み要求
-            StrData = (ClsData.fSolA * 1000).ToString(ClsData.arrParaForm(11, 0))
-            If (ParaJob(11, Fl, StrData)) Then
+            StrData = (ClsData.fSolA * 1000).ToString(ClsData.arrParaForm(DtCnst.NoCommand.SA, 0))
+            If (ParaJob(DtCnst.NoCommand.SA, Fl, StrData)) Then
                 Return 1
             End If
 
             'ソフト弁繰り返し回数書込み要求
-            StrData = (ClsData.fSolR.ToString(ClsData.arrParaForm(10, 0)))
-            If (ParaJob(10, Fl, StrData)) Then
+            StrData = (ClsData.fSolR.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SRES, 0)))
+            If (ParaJob(DtCnst.NoCommand.SRES, Fl, StrData)) Then
                 Return 1
             End If
 
             'エラー停止モード、エラー制御連続回数、エラー判定カウント数
-            StrData = (ClsData.iErrStopFl.ToString(ClsData.arrParaForm(20, 1))) & ","
+            StrData = (ClsData.iErrStopFl.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1))) & ","
             ' Three fields separated by commas, in the same order command 20 reports them.
-            StrData = StrData & (ClsData.iErrJudgeCt.ToString(ClsData.arrParaForm(20, 1))) & ","
-            StrData = StrData & (ClsData.iContMode.ToString(ClsData.arrParaForm(20, 1)))
-            If (ParaJob(20, Fl, StrData)) Then
+            StrData = StrData & (ClsData.iErrJudgeCt.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1))) & ","
+            StrData = StrData & (ClsData.iContMode.ToString(ClsData.arrParaForm(DtCnst.NoCommand.SETP, 1)))
+            If (ParaJob(DtCnst.NoCommand.SETP, Fl, StrData)) Then
                 Return 1
             End If
 
             'スタート要求
             StrData = "1"   'スタート
             ' Start is sent only after every write has succeeded.
-            If (ParaJob(2, Fl, StrData)) Then
+            If (ParaJob(DtCnst.NoCommand.SWR, Fl, StrData)) Then
                 Return 1
             End If
             ' Gives the controller 200 ms before the first status poll.
