@@ -39,8 +39,8 @@ Public Class COMPort
     Public Const DC2 As Byte = &H12S
 
     Public Sub New()
-        ComOnline = 0
-        ComSt = 0
+        ComOnline = ComState.Offline
+        ComSt = ComState.Offline
         rx_ack = 0
         rx_stat = 0
         rx_len = 0
@@ -116,10 +116,10 @@ Public Class COMPort
             blRetu = False
         End Try
         ' State is reset even when Close throws, so callers see the port as offline and disabled.
-        ComOnline = 0
+        ComOnline = ComState.Offline
         ClsData.ERR_Flag = 0
         ClsData.EI_Flag = False
-        ComEnable = 0
+        ComEnable = ComState.Disable
         Return blRetu
     End Function
     '**********************************************************************
@@ -174,24 +174,24 @@ Public Class COMPort
         Try
             If COMPort.IsOpen = False Then
                 ClsData.EI_Flag = False
-                ComOnline = 0
+                ComOnline = ComState.Offline
                 Return 1
             End If
         Catch ex As Exception
             ClsData.EI_Flag = False
-            ComOnline = 0
+            ComOnline = ComState.Offline
             Return 1
         End Try
 
         If COMPort.IsOpen = False Then
             ClsData.EI_Flag = False
-            ComOnline = 0
+            ComOnline = ComState.Offline
             COM_Send_Receive = 1
             Exit Function
         End If
 
         If ClsData.ERR_Flag <> 0 Then
-            ComOnline = 0
+            ComOnline = ComState.Offline
             COM_Send_Receive = ClsData.ERR_Flag
             Exit Function
         End If
@@ -241,7 +241,7 @@ Public Class COMPort
 
         If iRet <> 0 Then
             ClsData.strRx = ""
-            ComOnline = 0
+            ComOnline = ComState.Offline
         End If
         ' Clearing MoniStr makes later frames count as unsolicited, and RxTextJob then discards
         ' their text.
@@ -261,7 +261,7 @@ Public Class COMPort
 
         If COMPort.IsOpen = False Then
             ClsData.EI_Flag = False
-            ComOnline = 0
+            ComOnline = ComState.Offline
             COM_Receiven = 1
             Exit Function
         End If
@@ -282,7 +282,7 @@ Public Class COMPort
             iRet = 3
         End Try
 
-        If iRet <> 0 Then ComOnline = 0
+        If iRet <> 0 Then ComOnline = ComState.Offline
         ClsData.Use_Flag = False
         COM_Receiven = iRet
     End Function
@@ -344,7 +344,7 @@ Public Class COMPort
                         ComPort.RtsEnable = False
                         .RBUF = ClsData.RxBufs
                         .TBUF = ClsData.TxBufs
-                        .ComEnable = 1
+                        .ComEnable = ComState.Online
                         ClsData.Use_Flag = False
                         ' Each call adds another handler, and two handlers would pass every byte
                         ' through RxTextJob twice, so call this once per SerialPort.
@@ -354,7 +354,7 @@ Public Class COMPort
         Catch
             'ステージコントロール通信
             ClsData.Use_Flag = False
-            Form1.COM_OBJ.ComEnable = 0
+            Form1.COM_OBJ.ComEnable = ComState.Disable
             Get_Com_Setting = False
             Exit Function
         End Try
@@ -537,11 +537,11 @@ Public Class COMPort
                                         If MoniStr = "" Then RcvOkFl = 1
                                         wk_st = CommandCheck()
                                         If wk_st = 0 Then
-                                            ComOnline = 1
+                                            ComOnline = ComState.Online
                                         End If
                                         rx_stat = 0
                                     Else
-                                        ComOnline = 0
+                                        ComOnline = ComState.Offline
                                         rx_stat = 0
                                     End If
                                 Catch ex As Exception
@@ -791,8 +791,8 @@ Public Class COMPort
                 Form1.StateToStartfl()
                 ' ComSt moves from 0 to 1 on the first status reply and is not changed by later
                 ' ones.
-                If Form1.COM_OBJ.ComSt = 0 Then
-                    Form1.COM_OBJ.ComSt = 1
+                If Form1.COM_OBJ.ComSt = ComState.Offline Then
+                    Form1.COM_OBJ.ComSt = ComState.Online
                 End If
                 iDispChangeFl = 1
                 '単位

@@ -107,7 +107,7 @@ Public Class ClsCont
                         Catch ex As Exception
                         End Try
                         mdData.StReadFl = 0
-                        COM_OBJ.ComOnline = 0
+                        COM_OBJ.ComOnline = ComState.Offline
                         mdData.SeqContFl = SeqCont.SeqOff
                         EdTime = System.DateTime.Now() '制御開始時間
                     ' States 1 to 4 run once per connection: load port settings, open the port,
@@ -397,10 +397,10 @@ Public Class ClsCont
                         ret = ParaJob(DtCnst.NoCommand.SRUN, 1, "1")
                         If mdData.SeqContFl = SeqCont.ComStop Then
                             If ret <> 0 Then
-                                ClsData.iStartFl = 0
+                                ClsData.iStartFl = StsStop
                                 mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                ClsData.iStartFl = 1
+                                ClsData.iStartFl = StsStart
                                 'スイッチ状態読出し
                                 ret = ComStartReq()
                                 If mdData.SeqContFl = SeqCont.ComStop Then
@@ -425,10 +425,10 @@ Public Class ClsCont
                         ret = ParaJob(DtCnst.NoCommand.SRUN, 1, "0")
                         If mdData.SeqContFl = SeqCont.ComStart Then
                             If ret <> 0 Then
-                                ClsData.iStartFl = 0
+                                ClsData.iStartFl = StsStop
                                 mdData.SeqContFl = SeqCont.SeqErr 'エラー 
                             Else
-                                ClsData.iStartFl = 1
+                                ClsData.iStartFl = StsStart
                                 'スイッチ状態読出し
                                 ret = ComStartReq()
                                 If mdData.SeqContFl = SeqCont.ComStart Then
@@ -526,7 +526,7 @@ Public Class ClsCont
                         Try
                             If mdData.ComCont.IsOpen = True Then
                                 mdData.ComCont.Close()
-                                COM_OBJ.ComOnline = 0
+                                COM_OBJ.ComOnline = ComState.Offline
                             End If
                         Catch ex As Exception
                         End Try
@@ -607,9 +607,9 @@ Public Class ClsCont
             Case "M"
                 ClsData.iStsStatus = 4
             Case "G"
-                ClsData.iStsStatus = 5
+                ClsData.iStsStatus = StsStatus.StoTimeOut
             Case "E"
-                ClsData.iStsStatus = 6
+                ClsData.iStsStatus = StsStatus.StsErrStop
         End Select
         Return ClsData.iStsStatus
 
@@ -633,15 +633,15 @@ Public Class ClsCont
             ' Only status 4 counts as started. Every other status, including 5, clears iStartFl.
             Select Case (ClsData.iStsStatus)
                 Case 3 '停止中
-                    ClsData.iStartFl = 0
+                    ClsData.iStartFl = StsStop
                 Case 4 '制御開始中
-                    ClsData.iStartFl = 1
-                Case 5 '制御中
-                    ClsData.iStartFl = 0
-                Case 6 'エラー停止
-                    ClsData.iStartFl = 0
+                    ClsData.iStartFl = StsStart
+                Case StsStatus.StoTimeOut '制御中
+                    ClsData.iStartFl = StsStop
+                Case StsStatus.StsErrStop 'エラー停止
+                    ClsData.iStartFl = StsStop
                 Case Else
-                    ClsData.iStartFl = 0
+                    ClsData.iStartFl = StsStop
             End Select
 
         Catch ex As Exception
@@ -664,7 +664,7 @@ Public Class ClsCont
         If iParaTemp <> 0 Then
             ' A failed counter read also clears iStartFl. A non-numeric reply throws out of this
             ' function to the caller's handler.
-            ClsData.iStartFl = 0
+            ClsData.iStartFl = StsStop
             Return iParaTemp
         Else
             ClsData.lLifeCt = Convert.ToUInt32(StrParaTemp)
@@ -2160,7 +2160,7 @@ Public Class ClsCont
             ' behind.
             If COM_OBJ.COM_Send_Receive(COMPort, Tx, Rx, del) = 0 Then
                 If COM_OBJ.BccCheck(Rx) Then
-                    COM_OBJ.ComOnline = 1
+                    COM_OBJ.ComOnline = ComState.Online
                     ' A good reply marks the link online and ends the loop.
                     Error_cnt = 0
                     RsSendReceive = ""
@@ -2178,7 +2178,7 @@ Public Class ClsCont
                 ' timeouts.
                 If Error_cnt >= 3 Then
                     RsSendReceive = RsSendReceive + "Sirial Interfase Error"
-                    COM_OBJ.ComOnline = 0
+                    COM_OBJ.ComOnline = ComState.Offline
                     RsSendReceive = "タイムアウト"
                     Exit Do
                 End If

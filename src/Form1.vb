@@ -890,7 +890,7 @@ Public Class Form1
                 ' When a run stops, errors are fetched once from the tester.
                 If StartFlBk <> ClsData.iStartFl Then
                     StartFlBk = ClsData.iStartFl
-                    If ClsData.iStartFl = 0 Then ComErrReq()
+                    If ClsData.iStartFl = StsStop Then ComErrReq()
                 End If
                 DispStatus()
                 If OnLineBk <> COM_OBJ.ComOnline Then
@@ -1044,10 +1044,9 @@ Public Class Form1
     '試験回数クリアファンクション
     Private Sub BtClear_Click(sender As Object, e As EventArgs) Handles BtClear.Click
         BtClear.Enabled = False
-        ' 6 is DialogResult.Yes. If another message box is open, MessBoxDisp returns None and the
-        ' clear is skipped.
-        If MessBoxDisp("試験回数をクリアします。", "クリア確認", MessageBoxButtons.YesNo) = 6 Then
-            If ClsData.iStartFl = 1 Then
+        ' If another message box is open, MessBoxDisp returns None and the clear is skipped.
+        If MessBoxDisp("試験回数をクリアします。", "クリア確認", MessageBoxButtons.YesNo) = DialogResult.Yes Then
+            If ClsData.iStartFl = StsStart Then
                 MessBoxDisp("動作中のためキャンセルします。", "クリア確認")
                 If ClsData.iStartFl Then Exit Sub
                 BtClear.Enabled = True
@@ -1068,7 +1067,7 @@ Public Class Form1
     '試験停止ファンクション
     Private Sub BtStop_Click(sender As Object, e As EventArgs) Handles BtStop.Click
         Try
-            If ClsData.iStartFl = 0 Then Exit Sub
+            If ClsData.iStartFl = StsStop Then Exit Sub
             ' A second click delivered by DoEventsJob while the stop sequence is still running
             ' returns here.
             If BtStopEntry = 1 Then Exit Sub
@@ -1089,7 +1088,7 @@ Public Class Form1
                 DoEventsJob()
                 If ContCheck() = -1 Then Exit Do
             Loop
-            ClsData.iStartFl = 0
+            ClsData.iStartFl = StsStop
 
             ' Assigning to an Integer rounds half to even. A 0.5 s cycle gives 1.0, so 1 tick. A
             ' 1.0 s cycle gives 1.5, so 2 ticks. A 0.25 s cycle gives 0.75, so 1 tick.
@@ -1208,7 +1207,7 @@ Public Class Form1
             ClsData.iSolEnable = ClsData.iSolUnit * 8
             ComStartReq()
             ' Settings are read only when the tester is idle and not stopped on the preset count.
-            If (ClsData.iStartFl = 0) AndAlso ClsData.iStsStatus <> StsStatus.StoTimeOut Then
+            If (ClsData.iStartFl = StsStop) AndAlso ClsData.iStsStatus <> StsStatus.StoTimeOut Then
                 Do While SeqContFl <> SeqCont.ComExit
                     DoEventsJob()
                     If SeqContFl = SeqCont.SeqOff Then
@@ -1269,9 +1268,9 @@ Public Class Form1
             Case "M"           '試験中
                 ClsData.iStsStatus = 4
             Case "G"         '試験終了
-                ClsData.iStsStatus = 5
+                ClsData.iStsStatus = StsStatus.StoTimeOut
             Case "E"         'エラー発生中
-                ClsData.iStsStatus = 6
+                ClsData.iStsStatus = StsStatus.StsErrStop
         End Select
         Return ClsData.iStsStatus
     End Function
@@ -1283,9 +1282,9 @@ Public Class Form1
                 ClsData.iStartFl = StsStop
             Case 4          '設定前待機中Start不能
                 ClsData.iStartFl = StsStart
-            Case 5          '設定前待機中Start不能
+            Case StsStatus.StoTimeOut          '設定前待機中Start不能
                 ClsData.iStartFl = StsStop
-            Case 6          '試験中
+            Case StsStatus.StsErrStop          '試験中
                 ClsData.iStartFl = StsStop
             Case Else           'それ以外
                 ClsData.iStartFl = StsStop
@@ -1354,9 +1353,9 @@ Public Class Form1
                     ClsData.iStartFl = StsStop
                 Case 4          '設定前待機中Start不能 
                     ClsData.iStartFl = StsStart
-                Case 5          '設定前待機中Start不能 
+                Case StsStatus.StoTimeOut          '設定前待機中Start不能 
                     ClsData.iStartFl = StsStop
-                Case 6          '試験中
+                Case StsStatus.StsErrStop          '試験中
                     ClsData.iStartFl = StsStop
                 Case Else           'それ以外
                     ClsData.iStartFl = StsStop
