@@ -475,9 +475,6 @@ Public Class COMPort
         '
         '   OUTLINE
         '       受信データからテキストを作成する
-        Const LF As Byte = &HAS
-        Const CR As Byte = &HD
-        Const ACK As Byte = 6S
         Dim wk_st As Integer
         '
         '   PRG Start.act ---------------------------------------------------------------

@@ -118,17 +118,17 @@ Public Class Form1
             ' silently if the port has gone offline.
             For LpCt2 = 0 To cLoopMax
                 iRet = ComAllWr()
-                If iRet = 2 Then
+                If iRet = ComRet.comInAct Then
                     MessBoxDisp("動作中です。設定が出来ません。")
                     ComAllRead()
                     Exit For
-                ElseIf iRet = 1 Then
+                ElseIf iRet = ComRet.comErr Then
                     RtrayCt = RtrayCt + 1
                     If RtrayCt <= cRetrayCt Then Continue For
                     If COM_OBJ.ComSt = ComState.Offline Then Exit For
                     MessBoxDisp("送信タイムアウトエラーです。設定が出来ません。")
                     Exit For
-                ElseIf iRet = 0 Then
+                ElseIf iRet = ComRet.comOk Then
                     Exit For
                 End If
             Next
