@@ -19,16 +19,6 @@ Public Class FileIo
         End Try
         Return True
     End Function
-    Public Function Directry_Make(ByRef FolderName As String) As Boolean                 'フォルダー作成
-        Try
-            If Directory.Exists(FolderName) = False Then                    'フォルダーあるか確認
-                Directory.CreateDirectory(FolderName)                       'フォルダー作成
-            End If
-        Catch ex As Exception
-            Return False
-        End Try
-        Return True
-    End Function
     Public Function DirectoriMake() As Boolean        'Folder make
         Try
             ' The trailing backslash lets FileCheck append the file name directly. DirectryName

@@ -313,7 +313,7 @@ Public Class Form1
 
         SolPath = MyPath & "SOL\"   'データフォールダパス
         Try
-            File_.Directry_Make(SolPath)    'フォルダ生成
+            File_.DirectryMake(SolPath)    'フォルダ生成
             ClsData.strSolFileName = SolPath & ClsData.strSolName & ".csv"
             File_.SolDataRead(ClsData.strSolFileName)
         Catch ex As Exception
@@ -1616,28 +1616,6 @@ Public Class Form1
             ' テキストボックスに新しい値をセットする
             TextBox1.Text = ss
         End If
-    End Sub
-
-    '
-    '       ソレノイドタイプによる 動作変更
-    '
-    Public Sub SolSel()   'ソレノイドNo変更に係る 動作変更処理
-        If ClsData.strSolName = "CYLINDER" Then         'CYLINDER 選択
-            LbSolN.Visible = False
-            LbN.Visible = False
-            Lb_N.Visible = False
-            LbSolA.Visible = False
-            LbA.Visible = False
-            Lb_A.Visible = False
-        Else
-            LbSolN.Visible = True
-            LbN.Visible = True
-            Lb_N.Visible = True
-            LbSolA.Visible = True
-            LbA.Visible = True
-            Lb_A.Visible = True
-        End If
-
     End Sub
 
     'MessageBox対応　再入防止
