@@ -466,18 +466,18 @@ Public Class IniData
         IniWrite("STS", "焼損防止モード", ClsData.InterLockFl)
 
     End Sub
-    Sub IniRead(ByVal param1 As String, ByVal param2 As String, ByRef RetVal As String)
-        IniReadFile(RetVal, param1, param2, IniFileName)
+    Sub IniRead(ByVal strSec As String, ByVal strKey As String, ByRef RetVal As String)
+        IniReadFile(RetVal, strSec, strKey, IniFileName)
     End Sub
     ''' <summary>
     ''' The buffer holds 1024 characters. Longer values come back cut short by
     ''' GetPrivateProfileString.
     ''' </summary>
-    Sub IniReadFile(ByRef RetVal As String, ByVal param1 As String, ByVal param2 As String, ByVal strFile As String)
+    Sub IniReadFile(ByRef RetVal As String, ByVal strSec As String, ByVal strKey As String, ByVal strFile As String)
         Dim Moji As New StringBuilder(1024)
 
         RetVal = ""
-        GetPrivateProfileString(param1, param2, "<none>", Moji, Moji.Capacity, strFile)
+        GetPrivateProfileString(strSec, strKey, "<none>", Moji, Moji.Capacity, strFile)
         If Moji.ToString <> "<none>" Then
             RetVal = Moji.ToString
         End If
@@ -485,21 +485,21 @@ Public Class IniData
     ''' <summary>
     ''' Same as IniRead, but returns the value. A missing key gives "".
     ''' </summary>
-    Function IniReadStr(ByVal param1 As String, ByVal param2 As String) As String
+    Function IniReadStr(ByVal strSec As String, ByVal strKey As String) As String
         Dim OutVal As String
         OutVal = ""
-        IniReadFile(OutVal, param1, param2, IniFileName)
+        IniReadFile(OutVal, strSec, strKey, IniFileName)
 
         IniReadStr = OutVal
     End Function
-    Sub IniWrite(ByVal param1 As String, ByVal param2 As String, ByVal SetVal As String)
-        IniWriteFile(param1, param2, SetVal, IniFileName)
+    Sub IniWrite(ByVal strSec As String, ByVal strKey As String, ByVal SetVal As String)
+        IniWriteFile(strSec, strKey, SetVal, IniFileName)
     End Sub
     ''' <summary>
     ''' The return value is ignored, so a failed write goes unnoticed.
     ''' </summary>
-    Sub IniWriteFile(ByVal param1 As String, ByVal param2 As String, ByVal SetVal As String, ByVal strFile As String)
-        WritePrivateProfileString(param1, param2, SetVal, strFile)
+    Sub IniWriteFile(ByVal strSec As String, ByVal strKey As String, ByVal SetVal As String, ByVal strFile As String)
+        WritePrivateProfileString(strSec, strKey, SetVal, strFile)
     End Sub
     Public Class clsKoutei
     End Class
